@@ -293,7 +293,7 @@ End Sub
 		grdKeywords.ColumnCollection(m_FolderCol).Visible = True
 
     m_KeywordRowGridCollection = New CKeywordRowCollection
-    Me.m_KeywordRowGridCollection.Initialize()
+    m_KeywordRowGridCollection.Initialize()
 
 	End Sub
 
@@ -322,7 +322,7 @@ End Sub
     grdContacts.ColumnCollection(m_FolderCol).Visible = True
 
     m_AssociateRowGridCollection = New CAssocRowCollection
-    Me.m_AssociateRowGridCollection.Initialize()
+    m_AssociateRowGridCollection.Initialize()
 
   End Sub
 
@@ -404,7 +404,7 @@ End Sub
     InitializeGridContacts()
 
     iCount = 12
-    lCount = Me.m_AssociateRowGridCollection.count()
+    lCount = m_AssociateRowGridCollection.count()
 
     iCount = 14
     For i = 1 To lCount

@@ -1399,7 +1399,7 @@ ErrorHandler:
 
         myVersionPath = "OL2003"
 
-        myImageListFileBasepath = My.Application.Info.DirectoryPath & "\images\Toolbars\" & myVersionPath
+        myImageListFileBasepath = System.IO.Path.Combine(My.Application.Info.DirectoryPath, "images", "Toolbars", myVersionPath)
 
         ' These keys must match the strings returned by GetContainerFolderImage and
         ' GetFolderImage, plus the "PersonalFolders" and "TopLevelFolders" keys used when nodes

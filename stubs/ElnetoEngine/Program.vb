@@ -1,0 +1,15 @@
+' The start: mono ElnetoEngine.exe <mailbox folder> [message files...]
+Public Module Program
+  Public Function Main(args As String()) As Integer
+    If args.Length = 0 Then
+      Console.Error.WriteLine("usage: ElnetoEngine.exe <mailbox folder> [message files...]")
+      Return 2
+    End If
+    Dim engine As New Engine(args(0))
+    ' The add-in's and the page's assemblies are loaded, so CreateObject finds their ProgIds.
+    Dim loaded = {GetType(MailOrganizer.CMailOrganizer), GetType(MailOrganizerProp.UC1)}
+    engine.LoadModule("CMailOrganizer_NET.CMailOrganizer")
+    Application.Run(New MainForm(engine, args.Skip(1).ToArray()))
+    Return 0
+  End Function
+End Module
