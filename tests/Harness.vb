@@ -33,7 +33,7 @@ Public Module Ui
 
   ''' <summary>Runs the test's steps on the UI thread. A window still open after the time limit
   ''' is closed and fails the test.</summary>
-  Public Sub Run(action As Action, Optional seconds As Integer = 60)
+  Public Sub Run(action As Action, Optional seconds As Integer = 20)
     Dim failure As ExceptionDispatchInfo = Nothing
     Invoker().Invoke(Sub()
                        Unexpected.Clear()
@@ -187,5 +187,29 @@ Public Module Fixture
     For i = 0 To 3
       Setting("Order" & (i + 1), CStr(If(i < modes.Length, modes(i), 0)))
     Next
+  End Sub
+End Module
+
+Public Module Chooser
+  Public Const Name As String = "frmChooseOutlookFolders4"
+
+  ''' <summary>Selects the folder "Store\A\B" in the chooser's Explore tree, expanding on the way.</summary>
+  Public Sub SelectFolder(dialog As Form, folderPath As String)
+    Dim tree = Find(Of TreeView)(dialog, "TreeView1")
+    Dim nodes = tree.Nodes
+    Dim node As TreeNode = Nothing
+    For Each part In folderPath.Split("\"c)
+      If node IsNot Nothing Then node.Expand()
+      node = nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = part)
+      nodes = node.Nodes
+    Next
+    tree.SelectedNode = node
+  End Sub
+
+  ''' <summary>Opens the chooser's tab (0 Explore, 1 Search) and picks the folder there with OK.</summary>
+  Public Sub PickFolder(dialog As Form, folderPath As String)
+    Find(Of TabControl)(dialog, "vsIndexTab1").SelectedIndex = 0
+    SelectFolder(dialog, folderPath)
+    Click(dialog, "cmdOK")
   End Sub
 End Module

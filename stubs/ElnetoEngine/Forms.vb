@@ -92,7 +92,21 @@ Public Class InspectorForm
       buttons.Controls.Add(shown)
     Next
     Controls.Add(buttons)
-    AddHandler Inspector.Close, Sub() Close()
+    AddHandler Inspector.Close, Sub()
+                                  Enabled = True
+                                  Close()
+                                End Sub
+  End Sub
+
+  ''' <summary>Mono leaves the other windows disabled when a modal dialog ends with Hide(), as the
+  ''' chooser's does; when the program is idle this enables them again (only the top modal dialog's
+  ''' window, while one is open). A disabled window also ignores Close, hence the line above.</summary>
+  Public Shared Sub EnableWindows(sender As Object, e As EventArgs)
+    Dim shown = Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible).ToList()
+    Dim topModal = shown.LastOrDefault(Function(f) f.Modal)
+    For Each window In If(topModal Is Nothing, shown, New List(Of Form) From {topModal})
+      window.Enabled = True
+    Next
   End Sub
 End Class
 

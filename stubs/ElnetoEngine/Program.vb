@@ -9,6 +9,7 @@ Public Module Program
     ' The add-in's and the page's assemblies are loaded, so CreateObject finds their ProgIds.
     Dim loaded = {GetType(MailOrganizer.CMailOrganizer), GetType(MailOrganizerProp.UC1)}
     engine.LoadModule("CMailOrganizer_NET.CMailOrganizer")
+    AddHandler Application.Idle, AddressOf InspectorForm.EnableWindows
     Application.Run(New MainForm(engine, args.Skip(1).ToArray()))
     Return 0
   End Function
