@@ -239,6 +239,7 @@ Namespace C1.Win.C1FlexGrid.Classic
   ''' count from 1; with SelectionMode ListBox several rows can be selected.</summary>
   Public Class C1FlexGridClassic
     Inherits ListView
+    Implements ISupportInitialize
 
     Private ReadOnly m_rowData As New Dictionary(Of Integer, Object)
 
@@ -248,6 +249,12 @@ Namespace C1.Win.C1FlexGrid.Classic
       HideSelection = False
       MultiSelect = False
       GridLines = True
+    End Sub
+
+    Public Sub BeginInit() Implements ISupportInitialize.BeginInit
+    End Sub
+
+    Public Sub EndInit() Implements ISupportInitialize.EndInit
     End Sub
 
     Public Property ExplorerBar As ExplorerBarSettings

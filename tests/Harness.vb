@@ -57,15 +57,20 @@ Public Module Ui
                          Next
                        End Try
                      End Sub)
+    If failure IsNot Nothing AndAlso Unexpected.Count > 0 Then Throw New Exception(String.Join(vbLf, Unexpected), failure.SourceException)
     If failure IsNot Nothing Then failure.Throw()
     Xunit.Assert.Empty(Unexpected)
   End Sub
 
   ''' <summary>When a window with this name or title shows, runs the step on it once.</summary>
   Public Sub WhenShown(nameOrTitle As String, stepAction As Action(Of Form))
+    WhenShown(Function(f) f.Name = nameOrTitle OrElse f.Text = nameOrTitle, stepAction)
+  End Sub
+
+  Public Sub WhenShown(matches As Func(Of Form, Boolean), stepAction As Action(Of Form))
     Dim poll As New System.Windows.Forms.Timer With {.Interval = 50}
     AddHandler poll.Tick, Sub()
-                            Dim shown = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso (f.Name = nameOrTitle OrElse f.Text = nameOrTitle))
+                            Dim shown = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso matches(f))
                             If shown Is Nothing Then Exit Sub
                             poll.Stop()
                             poll.Dispose()
@@ -77,6 +82,11 @@ Public Module Ui
                             End Try
                           End Sub
     poll.Start()
+  End Sub
+
+  ''' <summary>When a message box shows, runs the step on it once.</summary>
+  Public Sub WhenMessageBox(stepAction As Action(Of Form))
+    WhenShown(Function(f) f.GetType().Name.Contains("MessageBox"), stepAction)
   End Sub
 
   Public Function Find(Of T As Control)(parent As Control, name As String) As T
@@ -212,4 +222,32 @@ Public Module Chooser
     SelectFolder(dialog, folderPath)
     Click(dialog, "cmdOK")
   End Sub
+End Module
+
+Public Module Page
+  ''' <summary>The engine's options dialog with the page, shown; the page has loaded.</summary>
+  Public Function OpenOptions(engine As ElnetoEngine.Engine) As ElnetoEngine.OptionsForm
+    Dim dialog As New ElnetoEngine.OptionsForm(engine)
+    dialog.Show()
+    Return dialog
+  End Function
+
+  ''' <summary>Calls a control's protected On... method, as the control does on user input.</summary>
+  Public Sub Raise(target As Control, method As String, args As EventArgs)
+    target.GetType().GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing, {args.GetType()}, Nothing).Invoke(target, {args})
+  End Sub
+
+  ''' <summary>Runs the grid's context-menu command (0 Add, 1 Edit, 2 Delete) as a click.</summary>
+  Public Sub MenuCommand(grid As Control, index As Integer)
+    grid.ContextMenuStrip.Items(index).PerformClick()
+  End Sub
+
+  ''' <summary>Presses a shortcut key in the control.</summary>
+  Public Sub Press(target As Control, keys As Keys)
+    Raise(target, "OnKeyDown", New KeyEventArgs(keys))
+  End Sub
+
+  Public Function GridRows(grid As ListView) As String()
+    Return grid.Items.Cast(Of ListViewItem)().Select(Function(row) String.Join("|", row.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(c) c.Text))).ToArray()
+  End Function
 End Module

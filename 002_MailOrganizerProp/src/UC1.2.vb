@@ -353,7 +353,7 @@ Else
           If organizeSettings = 1 Then
             If copyingAccount1 Then
               iCount = 20
-              moveToFolder2 = GlobalShared.PickOutlookFolder(oApp, olItem)
+              moveToFolder2 = GlobalShared.PickOutlookFolder(oApp, email)
               If Not moveToFolder2 Is Nothing Then
 
                 sentMailTarget = GetOutlookFolder(moveToFolder2.EntryId, moveToFolder2.StoreId)

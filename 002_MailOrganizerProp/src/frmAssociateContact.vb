@@ -239,11 +239,11 @@ ErrorHandler:
                 Dim keyname As String
 
                 keyname = m_key & m_RowPrefContactName & CStr(i)
-                SaveSetting(YSUtil_GetAppTitle, "MailOrganizer", keyname, pieces(i))
+                SaveSetting(YSUtil_GetAppTitle, "MailOrganizer", keyname, Trim(pieces(i)))
 
                 keyname = m_key & m_RowPrefContactTag & CStr(i)
                 ' Typed names carry no address, so the tag gets the same text as the name.
-                SaveSetting(YSUtil_GetAppTitle, "MailOrganizer", keyname, pieces(i))
+                SaveSetting(YSUtil_GetAppTitle, "MailOrganizer", keyname, Trim(pieces(i)))
             Next i
         End If
 

@@ -22,6 +22,8 @@ Public Class Engine
   ''' <summary>Opens the mailbox folder with Outlook.</summary>
   Public Sub New(mailboxFolder As String)
     m_app = New Outlook.Application(mailboxFolder)
+    ' The add-in's and the page's assemblies are loaded, so CreateObject finds their ProgIds.
+    Dim loaded = {GetType(MailOrganizer.CMailOrganizer), GetType(MailOrganizerProp.UC1)}
   End Sub
 
   Public Overrides ReadOnly Property olApp As Outlook.Application

@@ -6,8 +6,6 @@ Public Module Program
       Return 2
     End If
     Dim engine As New Engine(args(0))
-    ' The add-in's and the page's assemblies are loaded, so CreateObject finds their ProgIds.
-    Dim loaded = {GetType(MailOrganizer.CMailOrganizer), GetType(MailOrganizerProp.UC1)}
     engine.LoadModule("CMailOrganizer_NET.CMailOrganizer")
     AddHandler Application.Idle, AddressOf InspectorForm.EnableWindows
     Application.Run(New MainForm(engine, args.Skip(1).ToArray()))
