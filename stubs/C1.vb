@@ -161,15 +161,11 @@ Namespace C1.Win.C1FlexGrid
 
   <Flags>
   Public Enum ClearFlags
-    Content = 1
-    Style = 2
     UserData = 4
-    All = 7
   End Enum
 
   Public Enum FocusRectEnum
     None = 0
-    Light = 1
   End Enum
 
 End Namespace
@@ -177,7 +173,6 @@ End Namespace
 Namespace C1.Win.C1FlexGrid.Classic
 
   Public Enum ExplorerBarSettings
-    None = 0
     SortShow = 5
   End Enum
 
@@ -347,14 +342,11 @@ Namespace C1.Win.C1FlexGrid.Classic
       End Set
     End Property
 
-    Public Property TextMatrix(rowIndex As Integer, colIndex As Integer) As String
+    Public ReadOnly Property TextMatrix(rowIndex As Integer, colIndex As Integer) As String
       Get
         If rowIndex = 0 Then Return Columns(colIndex).Text
         Return Items(rowIndex - 1).SubItems(colIndex).Text
       End Get
-      Set(value As String)
-        Items(rowIndex - 1).SubItems(colIndex).Text = value
-      End Set
     End Property
 
     Public ReadOnly Property SelectedRows As Integer
@@ -379,15 +371,9 @@ Namespace C1.Win.C1FlexGrid.Classic
       End If
     End Sub
 
+    ''' <summary>Clears what the flags name; the rows themselves stay.</summary>
     Public Overloads Sub Clear(flags As C1.Win.C1FlexGrid.ClearFlags)
       If (flags And C1.Win.C1FlexGrid.ClearFlags.UserData) <> 0 Then m_rowData.Clear()
-      If (flags And C1.Win.C1FlexGrid.ClearFlags.Content) <> 0 Then
-        For Each entry As ListViewItem In Items
-          For Each cell As ListViewItem.ListViewSubItem In entry.SubItems
-            cell.Text = ""
-          Next
-        Next
-      End If
     End Sub
   End Class
 

@@ -38,8 +38,6 @@ Namespace Microsoft.Office.Interop.Outlook
   End Enum
 
   Public Enum OlInspectorClose
-    olSave = 0
-    olDiscard = 1
     olPromptForSave = 2
   End Enum
 

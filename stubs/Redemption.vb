@@ -79,19 +79,17 @@ Namespace Redemption
 
   Public Class RDOStore
     Private ReadOnly m_box As Mailbox
-    Private m_name As String
+    Private ReadOnly m_name As String
 
     Friend Sub New(box As Mailbox, name As String)
       m_box = box
       m_name = name
     End Sub
 
-    Public Property Name As String
+    Public ReadOnly Property Name As String
       Get
         Return m_name
       End Get
-      Set(value As String)
-      End Set
     End Property
 
     Public ReadOnly Property StoreKind As rdoStoreKind

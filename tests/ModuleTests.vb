@@ -72,6 +72,19 @@ Public Class ModuleTests
   End Sub
 
   <Fact>
+  Public Sub M3_KeywordRules_AFolderThatIsGoneLeavesTheMessageAndIsLogged()
+    Ui.Run(Sub()
+             Dim engine = NewEngine()
+             Orders(engine, 2)
+             KeywordRule("7", "invoice", MakeFolder(engine, "\\Mailbox\Invoices"))
+             Directory.Delete(Path.Combine(MailboxRoot, "Mailbox", "Invoices"))
+             Deliver(engine, "invoice 1")
+             Assert.Equal({"invoice 1"}, Subjects(Inbox(engine)))
+             Assert.Contains("MoveIt: Error occurred: Could not fetch the RDO 'Move To' folder", File.ReadAllText(LogFile()))
+           End Sub)
+  End Sub
+
+  <Fact>
   Public Sub M4_ContactRules_MatchSenderNameThenAddressThenRecipients()
     Ui.Run(Sub()
              Dim engine = NewEngine()
