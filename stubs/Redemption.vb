@@ -348,7 +348,7 @@ Namespace Redemption
           For Each entry In m_item.Header({"To", "Cc", "Bcc"}(kind - 1)).Split(","c).Where(Function(e) e.Trim() <> "")
             Dim name As String = "", address As String = ""
             MailItem.SplitAddress(entry, name, address)
-            list.Entries.Add(New SafeRecipient With {.Type = kind, .Name = name, .Address = address, .AddressEntry = New AddressEntry(address)})
+            list.Add(kind, name, address)
           Next
         Next
         Return list
@@ -382,7 +382,11 @@ Namespace Redemption
   End Class
 
   Public Class SafeRecipients
-    Friend ReadOnly Entries As New List(Of SafeRecipient)
+    Private ReadOnly Entries As New List(Of SafeRecipient)
+
+    Friend Sub Add(kind As OlMailRecipientType, name As String, address As String)
+      Entries.Add(New SafeRecipient With {.Type = kind, .Name = name, .Address = address, .AddressEntry = New AddressEntry(address)})
+    End Sub
 
     Public ReadOnly Property Count As Integer
       Get
@@ -441,8 +445,7 @@ Namespace Redemption
       If picked Is Nothing Then Return Nothing
       Dim list As New SafeRecipients
       For Each index In picked
-        Dim address = entries(index).Header("Email1Address")
-        list.Entries.Add(New SafeRecipient With {.Type = OlMailRecipientType.olTo, .Name = entries(index).Header("FullName"), .Address = address, .AddressEntry = New AddressEntry(address)})
+        list.Add(OlMailRecipientType.olTo, entries(index).Header("FullName"), entries(index).Header("Email1Address"))
       Next
       Return list
     End Function

@@ -10,26 +10,20 @@ Public Class CAssocRowCollection
     Private m_rows As New List(Of CAssociateRow)
 
     Public Sub Initialize()
-        Dim settings As Object = GetAllSettings(CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer")
         Dim row As CAssociateRow
-        Dim i As Integer
 
         m_rows = New List(Of CAssociateRow)
-        If settings Is Nothing Then Exit Sub
-        For i = 0 To UBound(settings, 1)
-            If CStr(settings(i, 0)).EndsWith("AssocContactCount") Then
-                row = New CAssociateRow
-                row.Key = Strings.Left(settings(i, 0), Len(settings(i, 0)) - Len("AssocContactCount"))
-                For n As Integer = 1 To CInt(settings(i, 1))
-                    row.ContactNames.Add(GetSetting(CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", row.Key & "AssocContactName" & n, ""))
-                Next
-                For n As Integer = 1 To CInt(GetSetting(CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", row.Key & "AssocFolderCount", "0"))
-                    row.FolderNames.Add(GetSetting(CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", row.Key & "AssocFolderName" & n, ""))
-                Next
-                m_rows.Add(row)
-            End If
+        For Each key As String In RuleKeys("AssocContactCount")
+            row = New CAssociateRow
+            row.Key = key
+            For n As Integer = 1 To CInt(GetSetting(CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", key & "AssocContactCount", "0"))
+                row.ContactNames.Add(GetSetting(CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", key & "AssocContactName" & n, ""))
+            Next
+            For n As Integer = 1 To CInt(GetSetting(CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", key & "AssocFolderCount", "0"))
+                row.FolderNames.Add(GetSetting(CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", key & "AssocFolderName" & n, ""))
+            Next
+            m_rows.Add(row)
         Next
-        m_rows.Sort(Function(a, b) String.CompareOrdinal(a.Key, b.Key))
     End Sub
 
     Public Function count() As Integer

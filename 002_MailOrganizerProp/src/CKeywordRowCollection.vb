@@ -9,24 +9,18 @@ Public Class CKeywordRowCollection
     Private m_rows As New List(Of CKeywordRow)
 
     Public Sub Initialize()
-        Dim settings As Object = GetAllSettings(CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer")
         Dim row As CKeywordRow
-        Dim i As Integer
 
         m_rows = New List(Of CKeywordRow)
-        If settings Is Nothing Then Exit Sub
-        For i = 0 To UBound(settings, 1)
-            If CStr(settings(i, 0)).EndsWith("Keywords") Then
-                row = New CKeywordRow
-                row.Key = Strings.Left(settings(i, 0), Len(settings(i, 0)) - Len("Keywords"))
-                row.Keywords = settings(i, 1)
-                For n As Integer = 1 To CInt(GetSetting(CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", row.Key & "KeywordFolderCount", "0"))
-                    row.FolderNames.Add(GetSetting(CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", row.Key & "KeywordFolderName" & n, ""))
-                Next
-                m_rows.Add(row)
-            End If
+        For Each key As String In RuleKeys("Keywords")
+            row = New CKeywordRow
+            row.Key = key
+            row.Keywords = GetSetting(CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", key & "Keywords", "")
+            For n As Integer = 1 To CInt(GetSetting(CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", key & "KeywordFolderCount", "0"))
+                row.FolderNames.Add(GetSetting(CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", key & "KeywordFolderName" & n, ""))
+            Next
+            m_rows.Add(row)
         Next
-        m_rows.Sort(Function(a, b) String.CompareOrdinal(a.Key, b.Key))
     End Sub
 
     Public Function count() As Integer

@@ -332,6 +332,23 @@ errorHandler:
 
     End Function
 
+    ''' <summary>
+    ''' The keys of the rules kept in the MailOrganizer settings: the start of each setting name that
+    ''' ends with the suffix, in key order. For "12Keywords" and suffix "Keywords" the key is "12".
+    ''' </summary>
+    Public Function RuleKeys(ByVal suffix As String) As List(Of String)
+        Dim settings As Object = GetAllSettings(YSUtil_GetAppTitle(), m_section)
+        Dim keys As New List(Of String)
+        Dim i As Integer
+
+        If settings Is Nothing Then Return keys
+        For i = 0 To UBound(settings, 1)
+            If CStr(settings(i, 0)).EndsWith(suffix) Then keys.Add(Left(settings(i, 0), Len(settings(i, 0)) - Len(suffix)))
+        Next
+        keys.Sort(StringComparer.Ordinal)
+        Return keys
+    End Function
+
     Public Sub WriteToLog(ByRef moduleName As String, ByRef message As String)
         Dim logger As ElnetoShared.CLog = New ElnetoShared.CLog
 
