@@ -231,12 +231,12 @@ Namespace Microsoft.Office.Interop.Outlook
   Public Class MAPIFolder
     Friend ReadOnly Box As Mailbox
     Friend ReadOnly RelPath As String
-    Private ReadOnly m_items As Items
+    ''' <summary>The ItemAdd handlers added through any of the folder's Items.</summary>
+    Friend ItemAddHandlers As ItemsEvents_ItemAddEventHandler
 
     Friend Sub New(box As Mailbox, relPath As String)
       Me.Box = box
       Me.RelPath = relPath
-      m_items = New Items(Me)
     End Sub
 
     Public ReadOnly Property EntryID As String
@@ -277,9 +277,10 @@ Namespace Microsoft.Office.Interop.Outlook
       End Get
     End Property
 
+    ''' <summary>Each read gives a collection with a walk position of its own, as Outlook's does.</summary>
     Public ReadOnly Property Items As Items
       Get
-        Return m_items
+        Return New Items(Me)
       End Get
     End Property
 
@@ -291,17 +292,29 @@ Namespace Microsoft.Office.Interop.Outlook
       If Not item.Headers.ContainsKey("Received") Then item.Headers("Received") = MailItem.FormatDate(Now)
       item.Save()
       item = MailItem.Load(Box, item.FilePath)
-      m_items.RaiseItemAdd(item)
+      Items.RaiseItemAdd(item)
       Return item
     End Function
   End Class
+
+  Public Delegate Sub ItemsEvents_ItemAddEventHandler(Item As Object)
 
   Public Class Items
     Private ReadOnly m_folder As MAPIFolder
     Private m_walk As String()
     Private m_position As Integer
 
-    Public Event ItemAdd(Item As Object)
+    Public Custom Event ItemAdd As ItemsEvents_ItemAddEventHandler
+      AddHandler(value As ItemsEvents_ItemAddEventHandler)
+        m_folder.ItemAddHandlers = [Delegate].Combine(m_folder.ItemAddHandlers, value)
+      End AddHandler
+      RemoveHandler(value As ItemsEvents_ItemAddEventHandler)
+        m_folder.ItemAddHandlers = [Delegate].Remove(m_folder.ItemAddHandlers, value)
+      End RemoveHandler
+      RaiseEvent(Item As Object)
+        If m_folder.ItemAddHandlers IsNot Nothing Then m_folder.ItemAddHandlers.Invoke(Item)
+      End RaiseEvent
+    End Event
 
     Friend Sub New(folder As MAPIFolder)
       m_folder = folder

@@ -136,23 +136,34 @@ Public Class ChooserTests
   End Sub
 
   <Fact>
-  Public Sub M7_SearchTab_ListsTheSavedFoldersAndReturnsThePickedOne()
+  Public Sub M7_SearchTab_ListsTheSavedFoldersNarrowsThemAsTypedAndFilesIntoThePickedOne()
     Ui.Run(Sub()
              Dim engine = NewEngine()
+             Orders(engine, 1)
+             Setting("PromptOutlookFolder", "True")
              Dim projects = MakeFolder(engine, "\\Mailbox\Bob's Projects")
              File.WriteAllText(Path.Combine(ElnetoShared.CYSUtil.YSUtil_GetAppDataFolder(False), "MyFolderList.xml"),
                "<xml xmlns:s='uuid:BDC6E3F0-6DA3-11d1-A2A3-00AA00C14882' xmlns:rs='urn:schemas-microsoft-com:rowset' xmlns:z='#RowsetSchema'>" &
-               "<rs:data><z:row FolderPath='\\Mailbox\Inbox'/><z:row FolderPath='\\Mailbox\BobChr$(39)s Projects'/></rs:data></xml>")
-             Dim listed As String() = Nothing
-             Dim folder = Choose(engine, Sub(dialog)
-                                           Find(Of TabControl)(dialog, "vsIndexTab1").SelectedIndex = 1
-                                           Dim list = Find(Of ListBox)(dialog, "lstSearchResults")
-                                           listed = list.Items.Cast(Of String)().ToArray()
-                                           list.SelectedIndex = 1
-                                           Click(dialog, "cmdOK")
-                                         End Sub)
-             Assert.Equal({"\\Mailbox\Inbox", "\\Mailbox\Bob's Projects"}, listed)
-             Assert.Equal(projects.EntryID, folder.EntryId)
+               "<rs:data><z:row FolderPath='\\Mailbox\Inbox'/><z:row FolderPath='\\Mailbox\BobChr$(39)s Projects'/><z:row FolderPath='\\Mailbox\Invoices'/></rs:data></xml>")
+             Dim listed As String() = Nothing, narrowed As String() = Nothing, cleared As String() = Nothing
+             WhenShown(Chooser.Name, Sub(dialog)
+                                       Find(Of TabControl)(dialog, "vsIndexTab1").SelectedIndex = 1
+                                       Dim list = Find(Of ListBox)(dialog, "lstSearchResults")
+                                       Dim searchFor = Find(Of TextBox)(dialog, "txtSearchFor")
+                                       listed = list.Items.Cast(Of String)().ToArray()
+                                       searchFor.Text = "in"
+                                       searchFor.Text = ""
+                                       cleared = list.Items.Cast(Of String)().ToArray()
+                                       searchFor.Text = "'S PROJ"
+                                       narrowed = list.Items.Cast(Of String)().ToArray()
+                                       list.SelectedIndex = 0
+                                       Click(dialog, "cmdOK")
+                                     End Sub)
+             Deliver(engine, "Plans")
+             Assert.Equal({"\\Mailbox\Inbox", "\\Mailbox\Bob's Projects", "\\Mailbox\Invoices"}, listed)
+             Assert.Equal(listed, cleared)
+             Assert.Equal({"\\Mailbox\Bob's Projects"}, narrowed)
+             Assert.Equal({"Plans"}, Subjects(projects))
              Assert.Equal({"\\Mailbox\Bob's Projects", "1"}, {Setting("MRUFolder1"), Setting("LastFolderTabShown")})
            End Sub)
   End Sub
@@ -183,7 +194,11 @@ Public Class ChooserTests
              Dim engine = NewEngine()
              Dim deleted = Choose(engine, Sub(dialog) Click(dialog, "cmdDeleteTheEmail"))
              Assert.Equal(engine.olApp.Session.GetDefaultFolder(Outlook.OlDefaultFolders.olFolderDeletedItems).EntryID, deleted.EntryId)
-             Assert.Null(Choose(engine, Sub(dialog) Click(dialog, "cmdCancel")))
+             ' With no saved folder list, typing in Search For changes nothing (no error box).
+             Assert.Null(Choose(engine, Sub(dialog)
+                                          Find(Of TextBox)(dialog, "txtSearchFor").Text = "x"
+                                          Click(dialog, "cmdCancel")
+                                        End Sub))
            End Sub)
   End Sub
 

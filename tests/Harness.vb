@@ -154,10 +154,11 @@ Public Module Fixture
 
   Public Function Subjects(folder As Outlook.MAPIFolder) As List(Of String)
     Dim result As New List(Of String)
-    Dim item = folder.Items.GetFirst()
+    Dim walk = folder.Items
+    Dim item = walk.GetFirst()
     While item IsNot Nothing
       result.Add(item.Subject)
-      item = folder.Items.GetNext()
+      item = walk.GetNext()
     End While
     result.Sort()
     Return result

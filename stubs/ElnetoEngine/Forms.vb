@@ -54,10 +54,11 @@ Public Class MainForm
 
   Public Sub RefreshInbox()
     Dim items As New List(Of Outlook.MailItem)
-    Dim item = Inbox.Items.GetFirst()
+    Dim walk = Inbox.Items
+    Dim item = walk.GetFirst()
     While item IsNot Nothing
       items.Add(item)
-      item = Inbox.Items.GetNext()
+      item = walk.GetNext()
     End While
     Dim ids = items.Select(Function(i) i.EntryID).ToList()
     If ids.SequenceEqual(lstInbox.Items.Cast(Of ListViewItem)().Select(Function(row) row.Name)) Then Exit Sub

@@ -2128,7 +2128,36 @@ ErrorHandler:
     End Function
 
     Private Sub txtSearchFor_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtSearchFor.TextChanged
+        On Error GoTo ErrorHandler
 
+        Dim folder As String
+        Dim counter As Integer
+        Dim atLine As Integer
+
+        atLine = 2
+        ' With no saved folder list there is nothing to narrow.
+        If m_recordset Is Nothing Then Exit Sub
+        atLine = 4
+        lstSearchResults.Items.Clear()
+        m_recordset.MoveFirst()
+
+        For counter = 1 To m_recordset.RecordCount
+            atLine = 6
+            folder = m_recordset.Fields("FolderPath").Value
+            folder = Replace(folder, "Chr$(" & 39 & ")", "'")
+            folder = Replace(folder, "&amp;", "&")
+
+            atLine = 8
+            ' Paths holding the typed text, ignoring case; an empty box keeps them all.
+            If InStr(1, folder, txtSearchFor.Text, CompareMethod.Text) > 0 Then lstSearchResults.Items.Add(folder)
+
+            m_recordset.MoveNext()
+        Next counter
+        Exit Sub
+
+ErrorHandler:
+        folder = "Error occurred at line " & atLine & ".  Reason: " & Err.Description
+        YSUtil_MsgBox(folder, MsgBoxResult.Ok, "MailOrganizer.txtSearchFor_TextChanged")
     End Sub
 
     ''' <summary>
