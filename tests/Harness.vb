@@ -217,7 +217,7 @@ Public Module Chooser
     tree.SelectedNode = node
   End Sub
 
-  ''' <summary>Opens the chooser's tab (0 Explore, 1 Search) and picks the folder there with OK.</summary>
+  ''' <summary>Opens the chooser's Explore tab and picks the folder there with OK.</summary>
   Public Sub PickFolder(dialog As Form, folderPath As String)
     Find(Of TabControl)(dialog, "vsIndexTab1").SelectedIndex = 0
     SelectFolder(dialog, folderPath)

@@ -139,7 +139,7 @@ Public Class PageTests
            End Sub)
   End Sub
 
-  ''' <summary>The name of the first setting that ends with the suffix, or Nothing.</summary>
+  ''' <summary>The name of the first setting that ends with the suffix, or "none".</summary>
   Private Shared Function GridKeyless(suffix As String) As String
     Dim all As Object = GetAllSettings(App, Section)
     If all Is Nothing Then Return "none"
