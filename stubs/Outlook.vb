@@ -124,10 +124,10 @@ Namespace Microsoft.Office.Interop.Outlook
       Return Folder(DefaultStore() & "\" & name)
     End Function
 
-    Friend Function MessageFromId(entryId As String) As MailItem
+    Friend Function MessageFromId(entryId As String) As OutlookItem
       If String.IsNullOrEmpty(entryId) OrElse Not Regex.IsMatch(entryId, "^M[0-9A-F]+$") Then Return Nothing
       Dim found = Directory.GetFiles(Root, entryId & ".eml", SearchOption.AllDirectories)
-      Return If(found.Length = 0, Nothing, MailItem.Load(Me, found(0)))
+      Return If(found.Length = 0, Nothing, OutlookItem.Load(Me, found(0)))
     End Function
 
     Friend Shared Function NewMessageId() As String
@@ -286,12 +286,12 @@ Namespace Microsoft.Office.Interop.Outlook
 
     ''' <summary>New mail arriving (the mail server's part): the file is stored under a new EntryID
     ''' and the folder's ItemAdd event is raised.</summary>
-    Public Function Deliver(messageFile As String) As MailItem
-      Dim item = MailItem.Load(Box, messageFile)
+    Public Function Deliver(messageFile As String) As OutlookItem
+      Dim item = OutlookItem.Load(Box, messageFile)
       item.FilePath = Path.Combine(Box.DiskPath(RelPath), Mailbox.NewMessageId() & ".eml")
-      If Not item.Headers.ContainsKey("Received") Then item.Headers("Received") = MailItem.FormatDate(Now)
+      If Not item.Headers.ContainsKey("Received") Then item.Headers("Received") = OutlookItem.FormatDate(Now)
       item.Save()
-      item = MailItem.Load(Box, item.FilePath)
+      item = OutlookItem.Load(Box, item.FilePath)
       Items.RaiseItemAdd(item)
       Return item
     End Function
@@ -346,7 +346,7 @@ Namespace Microsoft.Office.Interop.Outlook
         m_position += 1
         If m_position >= m_walk.Length Then Return Nothing
       Loop Until File.Exists(m_walk(m_position))
-      Return MailItem.Load(m_folder.Box, m_walk(m_position))
+      Return OutlookItem.Load(m_folder.Box, m_walk(m_position))
     End Function
 
     ''' <summary>Takes a filter of the form "[Property] = 'value'"; the first item whose property
@@ -355,7 +355,7 @@ Namespace Microsoft.Office.Interop.Outlook
       Dim m = Regex.Match(Filter, "^\s*\[([^\]]+)\]\s*=\s*'(.*)'\s*$")
       If Not m.Success Then Throw New ArgumentException("Cannot parse filter: " & Filter)
       For Each file In Files()
-        Dim item = MailItem.Load(m_folder.Box, file)
+        Dim item = OutlookItem.Load(m_folder.Box, file)
         Dim value As String = Nothing
         If item.Headers.TryGetValue(m.Groups(1).Value, value) AndAlso value = m.Groups(2).Value Then Return item
       Next
@@ -367,33 +367,47 @@ Namespace Microsoft.Office.Interop.Outlook
     End Sub
   End Class
 
-  ''' <summary>A message; items in Calendar, Contacts, Tasks, Journal and Notes folders are of the
-  ''' derived kinds below, so their type name tells the kind as in Outlook.</summary>
-  Public Class MailItem
+  ''' <summary>What every kind of item shares. Items in Calendar, Contacts, Tasks, Journal and Notes
+  ''' folders, and messages whose MessageClass header names a meeting or a report, are of the derived
+  ''' kinds below; all others are MailItems. Their type name tells the kind as in Outlook.</summary>
+  Public MustInherit Class OutlookItem
     Friend Box As Mailbox
     Friend FilePath As String
     Friend ReadOnly Headers As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
     Friend BodyText As String = ""
 
-    Friend Shared Function Load(box As Mailbox, file As String) As MailItem
-      Dim item As MailItem
+    Friend Shared Function Load(box As Mailbox, file As String) As OutlookItem
+      Dim lines = System.IO.File.ReadAllLines(file)
+      Dim headers As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+      Dim i As Integer = 0
+      While i < lines.Length AndAlso lines(i).Trim() <> ""
+        Dim colon = lines(i).IndexOf(":"c)
+        If colon > 0 Then headers(lines(i).Substring(0, colon).Trim()) = lines(i).Substring(colon + 1).Trim()
+        i += 1
+      End While
+      Dim messageClass As String = ""
+      If Not headers.TryGetValue("MessageClass", messageClass) Then messageClass = ""
+      Dim item As OutlookItem
       Select Case Mailbox.FolderKind(Path.GetFileName(Path.GetDirectoryName(file)))
         Case OlItemType.olAppointmentItem : item = New AppointmentItem
         Case OlItemType.olContactItem : item = New ContactItem
         Case OlItemType.olTaskItem : item = New TaskItem
         Case OlItemType.olJournalItem : item = New JournalItem
         Case OlItemType.olNoteItem : item = New NoteItem
-        Case Else : item = New MailItem
+        Case Else
+          If messageClass.StartsWith("IPM.Schedule.Meeting", StringComparison.OrdinalIgnoreCase) Then
+            item = New MeetingItem
+          ElseIf messageClass.StartsWith("REPORT.", StringComparison.OrdinalIgnoreCase) Then
+            item = New ReportItem
+          Else
+            item = New MailItem
+          End If
       End Select
       item.Box = box
       item.FilePath = file
-      Dim lines = System.IO.File.ReadAllLines(file)
-      Dim i As Integer = 0
-      While i < lines.Length AndAlso lines(i).Trim() <> ""
-        Dim colon = lines(i).IndexOf(":"c)
-        If colon > 0 Then item.Headers(lines(i).Substring(0, colon).Trim()) = lines(i).Substring(colon + 1).Trim()
-        i += 1
-      End While
+      For Each pair In headers
+        item.Headers(pair.Key) = pair.Value
+      Next
       item.BodyText = String.Join(vbCrLf, lines.Skip(i + 1))
       Return item
     End Function
@@ -450,33 +464,12 @@ Namespace Microsoft.Office.Interop.Outlook
       End Get
     End Property
 
-    Public ReadOnly Property SenderName As String
-      Get
-        Dim name As String = "", address As String = ""
-        SplitAddress(Header("From"), name, address)
-        Return name
-      End Get
-    End Property
-
-    Public ReadOnly Property SenderEmailAddress As String
-      Get
-        Dim name As String = "", address As String = ""
-        SplitAddress(Header("From"), name, address)
-        Return address
-      End Get
-    End Property
-
-    Public ReadOnly Property SenderEmailType As String
-      Get
-        Return "SMTP"
-      End Get
-    End Property
-
-    Public ReadOnly Property SentOnBehalfOfName As String
-      Get
-        Return Header("Sent-On-Behalf-Of")
-      End Get
-    End Property
+    ''' <summary>The sender's display name, or with address True the sender's address.</summary>
+    Friend Function Sender(address As Boolean) As String
+      Dim name As String = "", mail As String = ""
+      SplitAddress(Header("From"), name, mail)
+      Return If(address, mail, name)
+    End Function
 
     Public ReadOnly Property [To] As String
       Get
@@ -503,14 +496,14 @@ Namespace Microsoft.Office.Interop.Outlook
       FilePath = target
       Save()
       If source <> target Then System.IO.File.Delete(source)
-      Return MailItem.Load(Box, target)
+      Return OutlookItem.Load(Box, target)
     End Function
 
     ''' <summary>A copy in the same folder, under a new EntryID.</summary>
     Public Function Copy() As Object
       Dim target = Path.Combine(Path.GetDirectoryName(FilePath), Mailbox.NewMessageId() & ".eml")
       System.IO.File.Copy(FilePath, target)
-      Return MailItem.Load(Box, target)
+      Return OutlookItem.Load(Box, target)
     End Function
 
     ''' <summary>Moves the message to Deleted Items; from there it is removed.</summary>
@@ -554,18 +547,50 @@ Namespace Microsoft.Office.Interop.Outlook
     End Sub
   End Class
 
-  Public Class AppointmentItem : Inherits MailItem : End Class
-  Public Class ContactItem : Inherits MailItem : End Class
-  Public Class TaskItem : Inherits MailItem : End Class
-  Public Class JournalItem : Inherits MailItem : End Class
-  Public Class NoteItem : Inherits MailItem : End Class
+  ''' <summary>The kinds of item that carry a sender: mail and meetings (a report has none).</summary>
+  Public MustInherit Class MessageItem
+    Inherits OutlookItem
+
+    Public ReadOnly Property SenderName As String
+      Get
+        Return Sender(False)
+      End Get
+    End Property
+
+    Public ReadOnly Property SenderEmailAddress As String
+      Get
+        Return Sender(True)
+      End Get
+    End Property
+
+    Public ReadOnly Property SenderEmailType As String
+      Get
+        Return "SMTP"
+      End Get
+    End Property
+
+    Public ReadOnly Property SentOnBehalfOfName As String
+      Get
+        Return Header("Sent-On-Behalf-Of")
+      End Get
+    End Property
+  End Class
+
+  Public Class MailItem : Inherits MessageItem : End Class
+  Public Class MeetingItem : Inherits MessageItem : End Class
+  Public Class ReportItem : Inherits OutlookItem : End Class
+  Public Class AppointmentItem : Inherits OutlookItem : End Class
+  Public Class ContactItem : Inherits OutlookItem : End Class
+  Public Class TaskItem : Inherits OutlookItem : End Class
+  Public Class JournalItem : Inherits OutlookItem : End Class
+  Public Class NoteItem : Inherits OutlookItem : End Class
 
   Public Class Inspector
-    Private ReadOnly m_item As MailItem
+    Private ReadOnly m_item As OutlookItem
 
     Public Event Close()
 
-    Friend Sub New(item As MailItem)
+    Friend Sub New(item As OutlookItem)
       m_item = item
     End Sub
 

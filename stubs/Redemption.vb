@@ -249,9 +249,9 @@ Namespace Redemption
   End Class
 
   Public Class RDOMail
-    Private m_item As MailItem
+    Private m_item As OutlookItem
 
-    Friend Sub New(item As MailItem)
+    Friend Sub New(item As OutlookItem)
       m_item = item
     End Sub
 
@@ -269,7 +269,7 @@ Namespace Redemption
         Return m_item.ReceivedTime
       End Get
       Set(value As Date)
-        m_item.Headers("Received") = MailItem.FormatDate(value)
+        m_item.Headers("Received") = OutlookItem.FormatDate(value)
       End Set
     End Property
 
@@ -278,7 +278,7 @@ Namespace Redemption
         Return m_item.SentOn
       End Get
       Set(value As Date)
-        m_item.Headers("Date") = MailItem.FormatDate(value)
+        m_item.Headers("Date") = OutlookItem.FormatDate(value)
       End Set
     End Property
 
@@ -299,14 +299,14 @@ Namespace Redemption
   ''' <summary>Reads an Outlook item's properties without Outlook's security prompts.</summary>
   <ProgId("SSOutlook.SSSafeMailItem")>
   Public Class SafeMailItem
-    Private m_item As MailItem
+    Private m_item As OutlookItem
 
     Public Property Item As Object
       Get
         Return m_item
       End Get
       Set(value As Object)
-        m_item = CType(value, MailItem)
+        m_item = CType(value, OutlookItem)
       End Set
     End Property
 
@@ -324,19 +324,19 @@ Namespace Redemption
 
     Public ReadOnly Property SenderName As String
       Get
-        Return m_item.SenderName
+        Return m_item.Sender(False)
       End Get
     End Property
 
     Public ReadOnly Property SenderEmailAddress As String
       Get
-        Return m_item.SenderEmailAddress
+        Return m_item.Sender(True)
       End Get
     End Property
 
     Public ReadOnly Property SentOnBehalfOfName As String
       Get
-        Return m_item.SentOnBehalfOfName
+        Return m_item.Header("Sent-On-Behalf-Of")
       End Get
     End Property
 
@@ -347,7 +347,7 @@ Namespace Redemption
         For Each kind In {OlMailRecipientType.olTo, OlMailRecipientType.olCC, OlMailRecipientType.olBCC}
           For Each entry In m_item.Header({"To", "Cc", "Bcc"}(kind - 1)).Split(","c).Where(Function(e) e.Trim() <> "")
             Dim name As String = "", address As String = ""
-            MailItem.SplitAddress(entry, name, address)
+            OutlookItem.SplitAddress(entry, name, address)
             list.Add(kind, name, address)
           Next
         Next
@@ -357,7 +357,7 @@ Namespace Redemption
 
     Public ReadOnly Property Sender As AddressEntry
       Get
-        Return If(m_item.Header("From") = "", Nothing, New AddressEntry(m_item.SenderEmailAddress))
+        Return If(m_item.Header("From") = "", Nothing, New AddressEntry(m_item.Sender(True)))
       End Get
     End Property
 
@@ -439,8 +439,8 @@ Namespace Redemption
     ''' FullName and Email1Address headers, as a plain list. The picked entries, or Nothing.</summary>
     Public Function AddressBook(Optional Recipients As Object = Nothing, Optional Title As String = "", Optional OneAddress As Boolean = False) As SafeRecipients
       Dim contacts = Mailbox.Current.Folder(Mailbox.Current.DefaultStore() & "\Contacts")
-      Dim entries As New List(Of MailItem)
-      If contacts IsNot Nothing Then entries = Directory.GetFiles(Mailbox.Current.DiskPath(contacts.RelPath), "*.eml").OrderBy(Function(f) f, StringComparer.Ordinal).Select(Function(f) MailItem.Load(Mailbox.Current, f)).ToList()
+      Dim entries As New List(Of OutlookItem)
+      If contacts IsNot Nothing Then entries = Directory.GetFiles(Mailbox.Current.DiskPath(contacts.RelPath), "*.eml").OrderBy(Function(f) f, StringComparer.Ordinal).Select(Function(f) OutlookItem.Load(Mailbox.Current, f)).ToList()
       Dim picked = ListPicker.Pick(Title, entries.Select(Function(e) e.Header("FullName") & " <" & e.Header("Email1Address") & ">").ToArray(), Not OneAddress)
       If picked Is Nothing Then Return Nothing
       Dim list As New SafeRecipients

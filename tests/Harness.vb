@@ -146,11 +146,19 @@ Public Module Fixture
   End Function
 
   ''' <summary>Writes a message file and delivers it into the folder (the Inbox by default).</summary>
-  Public Function Deliver(engine As ElnetoEngine.Engine, subject As String, Optional from As String = "Ann Smith <ann@example.com>", Optional body As String = "Hello.", Optional headers As String = "To: Bob Jones <bob@example.com>", Optional folder As Outlook.MAPIFolder = Nothing) As Outlook.MailItem
+  Public Function Deliver(engine As ElnetoEngine.Engine, subject As String, Optional from As String = "Ann Smith <ann@example.com>", Optional body As String = "Hello.", Optional headers As String = "To: Bob Jones <bob@example.com>", Optional folder As Outlook.MAPIFolder = Nothing) As Outlook.OutlookItem
     Dim file = Path.GetTempFileName()
     IO.File.WriteAllText(file, "From: " & from & vbCrLf & headers & vbCrLf & "Subject: " & subject & vbCrLf & "Date: 2026-03-01 10:00:00" & vbCrLf & vbCrLf & body)
     Return If(folder, Inbox(engine)).Deliver(file)
   End Function
+
+  ''' <summary>The address book: entries "Name|address" in the default store's Contacts folder.</summary>
+  Public Sub AddressBook(engine As ElnetoEngine.Engine, ParamArray entries As String())
+    MakeFolder(engine, "\\Mailbox\Contacts")
+    For Each entry In entries
+      File.WriteAllText(Path.Combine(MailboxRoot, "Mailbox", "Contacts", "M" & Guid.NewGuid().ToString("N").ToUpperInvariant() & ".eml"), "FullName: " & entry.Split("|"c)(0) & vbCrLf & "Email1Address: " & entry.Split("|"c)(1) & vbCrLf & vbCrLf)
+    Next
+  End Sub
 
   Public Function Subjects(folder As Outlook.MAPIFolder) As List(Of String)
     Dim result As New List(Of String)

@@ -48,7 +48,7 @@ Public Class Engine
   End Sub
 
   ''' <summary>Opens the item in an inspector and lets every module add its buttons.</summary>
-  Public Function InspectorOpen(item As Outlook.MailItem) As Outlook.Inspector
+  Public Function InspectorOpen(item As Outlook.OutlookItem) As Outlook.Inspector
     Dim inspector = item.GetInspector()
     For Each theModule In Modules
       theModule.YSInspectorOpen(inspector)

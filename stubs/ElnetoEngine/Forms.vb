@@ -53,7 +53,7 @@ Public Class MainForm
   End Sub
 
   Public Sub RefreshInbox()
-    Dim items As New List(Of Outlook.MailItem)
+    Dim items As New List(Of Outlook.OutlookItem)
     Dim walk = Inbox.Items
     Dim item = walk.GetFirst()
     While item IsNot Nothing
@@ -64,13 +64,13 @@ Public Class MainForm
     If ids.SequenceEqual(lstInbox.Items.Cast(Of ListViewItem)().Select(Function(row) row.Name)) Then Exit Sub
     lstInbox.Items.Clear()
     For Each mail In items
-      lstInbox.Items.Add(New ListViewItem({mail.SenderName, mail.Subject}) With {.Name = mail.EntryID, .Tag = mail})
+      lstInbox.Items.Add(New ListViewItem({InspectorForm.SenderOf(mail), mail.Subject}) With {.Name = mail.EntryID, .Tag = mail})
     Next
   End Sub
 
   Public Sub OpenSelected()
     If lstInbox.SelectedItems.Count = 0 Then Exit Sub
-    Call New InspectorForm(Engine, CType(lstInbox.SelectedItems(0).Tag, Outlook.MailItem)).Show(Me)
+    Call New InspectorForm(Engine, CType(lstInbox.SelectedItems(0).Tag, Outlook.OutlookItem)).Show(Me)
   End Sub
 End Class
 
@@ -79,12 +79,12 @@ Public Class InspectorForm
 
   Public ReadOnly Inspector As Outlook.Inspector
 
-  Public Sub New(engine As Engine, item As Outlook.MailItem)
+  Public Sub New(engine As Engine, item As Outlook.OutlookItem)
     Inspector = engine.InspectorOpen(item)
     Text = item.Subject & " - Message"
     Size = New Drawing.Size(600, 400)
     Controls.Add(New TextBox With {.Dock = DockStyle.Fill, .Multiline = True, .ReadOnly = True, .ScrollBars = ScrollBars.Vertical, .Name = "txtMessage",
-                                   .Text = "From: " & item.SenderName & " <" & item.SenderEmailAddress & ">" & vbCrLf & "To: " & item.To & vbCrLf & "Subject: " & item.Subject & vbCrLf & vbCrLf & item.Body})
+                                   .Text = "From: " & SenderOf(item, True) & vbCrLf & "To: " & item.To & vbCrLf & "Subject: " & item.Subject & vbCrLf & vbCrLf & item.Body})
     Dim buttons As New FlowLayoutPanel With {.Dock = DockStyle.Top, .Height = 34, .Name = "pnlButtons"}
     For Each button In engine.Buttons.Where(Function(b) b.Inspector Is Inspector)
       Dim shown As New Button With {.Text = button.Caption, .AutoSize = True, .Name = "cmdModule" & button.Id}
@@ -98,6 +98,13 @@ Public Class InspectorForm
                                   Close()
                                 End Sub
   End Sub
+
+  ''' <summary>The sender's name (with its address when asked), or "" for a kind of item that has none.</summary>
+  Public Shared Function SenderOf(item As Outlook.OutlookItem, Optional withAddress As Boolean = False) As String
+    Dim message = TryCast(item, Outlook.MessageItem)
+    If message Is Nothing Then Return ""
+    Return message.SenderName & If(withAddress, " <" & message.SenderEmailAddress & ">", "")
+  End Function
 
   ''' <summary>Mono leaves the other windows disabled when a modal dialog ends with Hide(), as the
   ''' chooser's does; when the program is idle this enables them again (only the top modal dialog's
