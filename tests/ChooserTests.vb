@@ -46,6 +46,27 @@ Public Class ChooserTests
   End Sub
 
   <Fact>
+  Public Sub M5_ConfirmationMode_AReportWithoutSenderLeavesTheChooserForTheNextMessage()
+    Ui.Run(Sub()
+             Dim engine = NewEngine()
+             Orders(engine, 1)
+             Setting("PromptOutlookFolder", "True")
+             Dim projects = MakeFolder(engine, "\\Mailbox\Projects")
+             Dim errors = 0
+             WhenMessageBox(Sub(box)
+                              errors += 1
+                              box.Close()
+                            End Sub)
+             Deliver(engine, "Undeliverable: Plans", headers:="MessageClass: REPORT.IPM.Note.NDR")
+             WhenShown(Chooser.Name, Sub(dialog) PickFolder(dialog, "Mailbox\Projects"))
+             Deliver(engine, "Plans")
+             Assert.Equal(1, errors)
+             Assert.Equal({"Plans"}, Subjects(projects))
+             Assert.Equal({"Undeliverable: Plans"}, Subjects(Inbox(engine)))
+           End Sub)
+  End Sub
+
+  <Fact>
   Public Sub M6_CloseAndFile_FilesTheMailAndClosesItsWindow()
     Ui.Run(Sub()
              Dim engine = NewEngine()
@@ -68,13 +89,20 @@ Public Class ChooserTests
   End Sub
 
   <Fact>
-  Public Sub M6_CloseAndFile_IsOfferedOnlyForMail()
+  Public Sub M6_CloseAndFile_IsOfferedOnlyForMailAndFilesAMeetingRequest()
     Ui.Run(Sub()
              Dim engine = NewEngine()
              Dim calendar = MakeFolder(engine, "\\Mailbox\Calendar")
              Dim window As New ElnetoEngine.InspectorForm(engine, Deliver(engine, "Meeting", folder:=calendar))
              Assert.Empty(window.Controls.Find("cmdModule1", True))
              Assert.Equal("Close And File", Find(Of Button)(New ElnetoEngine.InspectorForm(engine, Deliver(engine, "Mail")), "cmdModule1").Text)
+             Dim projects = MakeFolder(engine, "\\Mailbox\Projects")
+             Dim meeting As New ElnetoEngine.InspectorForm(engine, Deliver(engine, "Review", headers:="MessageClass: IPM.Schedule.Meeting.Request"))
+             meeting.Show()
+             WhenShown(Chooser.Name, Sub(dialog) PickFolder(dialog, "Mailbox\Projects"))
+             Click(meeting, "cmdModule1")
+             Assert.True(meeting.IsDisposed)
+             Assert.Equal({"Review"}, Subjects(projects))
            End Sub)
   End Sub
 
@@ -132,6 +160,26 @@ Public Class ChooserTests
              Assert.Equal("\\Mailbox\Projects", shown)
              Assert.Equal(projects.EntryID, folder.EntryId)
              Assert.Equal({"\\Mailbox\Projects", ""}, {Setting("MRUFolder1"), If(Setting("MRUFolder2"), "")})
+             ' A listed folder that is gone by the time it is picked: the user is told, and the
+             ' dialog stays open for another choice.
+             Dim errors = 0, stayedOpen As Boolean
+             folder = Choose(engine, Sub(dialog)
+                                       Directory.Delete(Path.Combine(MailboxRoot, "Mailbox", "Projects"))
+                                       WhenMessageBox(Sub(box)
+                                                        errors += 1
+                                                        WhenMessageBox(Sub(second)
+                                                                         errors += 1
+                                                                         second.Close()
+                                                                       End Sub)
+                                                        box.Close()
+                                                      End Sub)
+                                       Find(Of TextBox)(dialog, "txtMRUFolder1").GetType().GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Find(Of TextBox)(dialog, "txtMRUFolder1"), {EventArgs.Empty})
+                                       stayedOpen = dialog.Visible
+                                       PickFolder(dialog, "Mailbox\Inbox")
+                                     End Sub)
+             Assert.Equal(2, errors)
+             Assert.True(stayedOpen)
+             Assert.Equal(Inbox(engine).EntryID, folder.EntryId)
            End Sub)
   End Sub
 
@@ -199,6 +247,30 @@ Public Class ChooserTests
                                           Find(Of TextBox)(dialog, "txtSearchFor").Text = "x"
                                           Click(dialog, "cmdCancel")
                                         End Sub))
+           End Sub)
+  End Sub
+
+  <Fact>
+  Public Sub M7_AChooserItsCallerMakes_ShowsAgainWithItsListsAndReturnsTheCheckedFolders()
+    Ui.Run(Sub()
+             Dim engine = NewEngine()
+             MakeFolder(engine, "\\Mailbox\Inbox\Q1")
+             MakeFolder(engine, "\\Mailbox\Inbox\Q2")
+             File.WriteAllText(Path.Combine(ElnetoShared.CYSUtil.YSUtil_GetAppDataFolder(False), "MyFolderList.xml"),
+               "<xml xmlns:rs='urn:schemas-microsoft-com:rowset' xmlns:z='#RowsetSchema'><rs:data><z:row FolderPath='\\Mailbox\Inbox\Q1'/></rs:data></xml>")
+             Dim dialog As New MailOrganizer.IncomingMailOrganizerShared.frmChooseOutlookFolders4 With {.Application = engine.olApp, .SingleFolderOnly = False}
+             For showing = 1 To 2
+               Dim listed = -1
+               WhenShown(Chooser.Name, Sub(shown)
+                                         listed = Find(Of ListBox)(shown, "lstSearchResults").Items.Count
+                                         Dim inbox = Find(Of TreeView)(shown, "TreeView1").Nodes(0).Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "Inbox")
+                                         inbox.Expand()
+                                         inbox.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "Q2").Checked = True
+                                         Click(shown, "cmdOK")
+                                       End Sub)
+               Assert.Equal({"Q2"}, dialog.ShowIt().Cast(Of ElnetoShared.CFolder)().Select(Function(f) f.Name).ToArray())
+               Assert.Equal(1, listed)
+             Next
            End Sub)
   End Sub
 

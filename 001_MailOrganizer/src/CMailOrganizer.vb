@@ -212,7 +212,7 @@ PROC_ERR:
 
   Private Function IModuleAPI_YSButtonAction(ByRef buttonId As Integer, ByRef CancelDefault As Boolean) As Integer Implements IModuleAPI.YSButtonAction
     Dim current_inspector As Outlook.Inspector = m_engine.olApp.ActiveInspector()
-    Dim mailItem As Outlook.MailItem = CType(current_inspector.CurrentItem, Outlook.MailItem)
+    Dim mailItem As Object = current_inspector.CurrentItem
     Dim folder As CFolder
     Dim theApp As Outlook.Application = m_engine.olApp
 

@@ -76,7 +76,7 @@ Public Class CProcessOneItem
                     If olSSFolder IsNot Nothing Then
                         rtn = 15
                         olFolder = GetOutlookFolder(oApp, olSSFolder.EntryId, olSSFolder.StoreId)
-                        WriteToLog("ProcessReceivedItem", "Outlook Folder: " & olFolder.Name)
+                        WriteToLog("ProcessReceivedItem", "Outlook Folder: " & olFolder?.Name)
                     End If
 
                     olSSFolder = Nothing
@@ -144,7 +144,7 @@ PROC_ERR:
             ' the rule key. Example: "InvoicesKeywords" gives key "Invoices". The per-key
             ' "KeywordFolder..." entries contain "Keyword" but not "Keywords", so they are not
             ' taken as rules.
-            pmin = CShort(InStr(valueList, "Keywords"))
+            pmin = CShort(InStr(AllAreaNames(MONode, 0), "Keywords"))
             If (pmin > 0) Then
                 key = Left(valueList, pmin - 1)
                 'Load the Keyword values into a list
@@ -301,7 +301,7 @@ PROC_ERR:
 
     ''' <summary>
     ''' Files the item into each folder listed under &lt;Key&gt;KeywordFolder1..Count. The result is
-    ''' that of the last folder only, and a count of 0 returns False.
+    ''' True once any folder took the item, and a count of 0 returns False.
     ''' </summary>
     Private Function KeywordsMoveToFolder(ByRef Key As String, ByRef olItem As Object) As Boolean
         On Error GoTo PROC_ERR
@@ -321,7 +321,7 @@ PROC_ERR:
             EntryID = GetSetting(ElnetoShared.CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", Key & "KeywordFolderEntryId" & Action, "0")
             StoreID = GetSetting(ElnetoShared.CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", Key & "KeywordFolderStoreId" & Action, "0")
             rtn = 4
-            KeywordsMoveToFolder = MoveIt(olItem, EntryID, StoreID, "KeywordsMoveToFolder")
+            If MoveIt(olItem, EntryID, StoreID, "KeywordsMoveToFolder") Then KeywordsMoveToFolder = True
         Next
         Exit Function
 
@@ -604,8 +604,8 @@ PROC_ERR:
     End Function
 
     ''' <summary>
-    ''' Same pattern as KeywordsMoveToFolder, reading Assoc folder entries. Only the last folder's
-    ''' result is returned.
+    ''' Same pattern as KeywordsMoveToFolder, reading Assoc folder entries. True once any folder
+    ''' took the item.
     ''' </summary>
     Private Function ContactMoveToFolder(ByRef Key As String, ByRef olItem As Object, ByRef firstTime As Boolean) As Boolean
         On Error GoTo PROC_ERR
@@ -623,9 +623,9 @@ PROC_ERR:
         For j = 1 To keyNum
             Value = GetSetting(ElnetoShared.CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", Key & "AssocFolderName" & j, "0")
             EntryID = GetSetting(ElnetoShared.CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", Key & "AssocFolderEntryId" & j, "0")
-            StoreID = GetSetting(ElnetoShared.CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", "AssocFolderStoreId" & j, "0")
+            StoreID = GetSetting(ElnetoShared.CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", Key & "AssocFolderStoreId" & j, "0")
             rtn = 4
-            ContactMoveToFolder = MoveIt(olItem, EntryID, StoreID, "ContactMoveToFolder")
+            If MoveIt(olItem, EntryID, StoreID, "ContactMoveToFolder") Then ContactMoveToFolder = True
         Next
         Exit Function
 PROC_ERR:
@@ -662,7 +662,7 @@ PROC_ERR:
             objRDOSession.MAPIOBJECT = m_olApp.GetNamespace("MAPI").MAPIOBJECT
         End If
         rtn = 6
-        rdoMsg = GetRDOMailItem(objRDOSession, olItem.EntryId, olItem.parent.EntryId)
+        rdoMsg = GetRDOMailItem(objRDOSession, olItem.EntryId, olItem.parent.StoreID)
         If rdoMsg IsNot Nothing Then
             rtn = 8
             rdoMyInbox = CType(GetRDOFolder(objRDOSession, olToFolderEntryId, olToFolderStoreId), Redemption.RDOFolder2)

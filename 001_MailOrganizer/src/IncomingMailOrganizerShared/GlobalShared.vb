@@ -20,7 +20,7 @@ Public Module GlobalShared
     ''' folder was chosen, the chooser reported an error, or a dialog was already open, m_queueIt is
     ''' set so the caller can keep the item for later.
     ''' </summary>
-    Public Function PickOutlookFolder(ByRef olApp As Outlook.Application, ByRef olItem As Outlook.MailItem) As CFolder
+    Public Function PickOutlookFolder(ByRef olApp As Outlook.Application, ByRef olItem As Object) As CFolder
         'Creating the Folder collection could take awhile, so
         'save off this item and let the global object process the item
         On Error GoTo HandleError
@@ -107,6 +107,7 @@ Public Module GlobalShared
         Exit Function
 
 HandleError:
+        m_userChoosingFolder = False
         moduleName = "Error occurred at line " & l1 & ".  Reason: " & Err.Description
 
         CYSUtil.YSUtil_MsgBox(moduleName, , "MailOrganizer.PickOutlookFolders")
@@ -175,7 +176,7 @@ HandleError:
                     l1 = 15
                     aolFolder = GetOutlookFolder(olApp, aFolder.EntryId, aFolder.StoreId)
                     moduleName = "ProcessQueuedItems"
-                    Message = "Outlook Folder: " & aolFolder.Name
+                    Message = "Outlook Folder: " & aolFolder?.Name
                     WriteToLog(moduleName, Message)
                     aFolder = Nothing
                 End If

@@ -4,6 +4,7 @@ Partial Class frmChooseOutlookFolders4
 #Region "Windows Form Designer generated code "
 	Public Sub New()
 		MyBase.New()
+		InitializeComponent()
 	End Sub
 	'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer

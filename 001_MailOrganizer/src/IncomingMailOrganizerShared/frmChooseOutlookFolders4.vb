@@ -30,6 +30,7 @@ Public Class frmChooseOutlookFolders4
     Private m_deleted As Boolean
     Private m_pickedMRU As Boolean
     Private m_pickedSelectedFolder As Boolean
+    Private m_folderNotOpened As Boolean
 
     Private m_errorOccurred As Boolean
     Private m_olVersion As String
@@ -159,9 +160,11 @@ Public Class frmChooseOutlookFolders4
             myStoreId = myFolder.StoreId
             myRDOFolder = GetRDOFolder(myRDOSession, myEntryId, myStoreId)
 
-            ' A Nothing result is treated as not found or not permitted. Returning here does not
-            ' stop cmdOk_Click, which still runs PrepareFolderlist and hides the form.
+            ' A Nothing result is treated as not found or not permitted. The dialog then stays
+            ' open, so the user can choose another folder or Cancel.
             If myRDOFolder Is Nothing Then
+                m_pickedMRU = False
+                m_folderNotOpened = True
                 MsgBox("Folder permission not granted or folder not found.  Please select another folder or choose Cancel and manually file this email.", vbOKOnly, "Incoming Mail Organizer")
                 myStoreId = "Error occurred.  Could not retrieve folder from MRU List: '" & myFolder.Name & "'"
                 YSUtil_MsgBox(myStoreId, MsgBoxResult.Ok, "MailOrganizer.cmdSelectedFolderOK")
@@ -207,6 +210,7 @@ Public Class frmChooseOutlookFolders4
                     m_pickedMRU = False 'KLUDGE'
                     m_pickedSelectedFolder = True
                 Else
+                    m_folderNotOpened = True
                     MsgBox("Folder not found or permission not granted.  Please select another folder or choose Cancel and manually file this email.", vbOKOnly, "Incoming Mail Organizer")
                     myStoreId = "Error occurred.  Could not retrieve folder from path '" & selectedFolder & "'"
                     YSUtil_MsgBox(myStoreId, MsgBoxResult.Ok, "MailOrganizer.cmdSelectedFolderOK")
@@ -285,10 +289,12 @@ ErrorHandler:
     Private Sub cmdOk_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOK.Click
         Dim strAppTitle As String
 
-        ' Search tab only. This resolves the list selection into m_folderList and sets
+        ' Search tab or an MRU pick. This resolves the list selection into m_folderList and sets
         ' m_pickedSelectedFolder, so PrepareFolderlist below keeps that list and does not read the
-        ' tree.
-        If vsIndexTab1.SelectedIndex = 1 Then SimulateSelectedFolderOKClick()
+        ' tree; a folder that can't be opened leaves the dialog open.
+        m_folderNotOpened = False
+        If vsIndexTab1.SelectedIndex = 1 Or m_pickedMRU Then SimulateSelectedFolderOKClick()
+        If m_folderNotOpened Then Exit Sub
 
         m_deleted = False
         m_cancelled = False
@@ -417,6 +423,7 @@ ErrorHandler:
 
                 End If
             End If
+            frmNewOutlookFolder1.Dispose()
         End If
         parentFolder = Nothing
         myFolder = Nothing
@@ -520,9 +527,6 @@ ErrorHandler:
         m_deleted = False
         m_pickedMRU = False
         m_errorOccurred = False
-
-
-        InitializeComponent()
 
         ' The Redemption session is attached to Outlook's own MAPI session through MAPIOBJECT, so
         ' it sees the same profile and stores.
@@ -879,11 +883,10 @@ ErrorHandler:
             Else
 
 
-                ' Only the top-level store nodes are visited here. A node is taken when it
-                ' IsSelected, not when it is Checked.
-                For counter = 0 To TreeView1.Nodes.Count - 1
-                    currentNode = TreeView1.Nodes(counter)
-                    If currentNode.IsSelected = True Then
+                ' Every node of the tree is visited, and each checked folder is taken (a
+                ' placeholder child has no entry ID).
+                For Each currentNode In AllTreeNodes(TreeView1.Nodes)
+                    If currentNode.Checked = True And currentNode.Name <> "" Then
                         myFolder = New ElnetoShared.CFolder
                         myFolder.Name = currentNode.Text
                         tempFolder = currentNode.FullPath
@@ -933,7 +936,7 @@ ErrorHandler:
                         myFolder = Nothing
                     End If
                     currentNode = Nothing
-                Next counter
+                Next currentNode
             End If
 
             'now for the MRU list
@@ -1239,6 +1242,7 @@ ErrorHandler:
 
 ErrorHandler:
         System.Windows.Forms.Cursor.Current = Cursors.Default
+        TreeView1.EndUpdate()
         Dim errorText As String
         errorText = "Error occurred.  Reason: " & Err.Description
         YSUtil_MsgBox(errorText, 0, "ChooseOutlookFolders.Expand")
@@ -1339,6 +1343,18 @@ ErrorHandler:
 
     End Sub
 
+
+    ''' <summary>
+    ''' The nodes and all their descendants, each parent before its children.
+    ''' </summary>
+    Private Iterator Function AllTreeNodes(ByVal nodes As System.Windows.Forms.TreeNodeCollection) As IEnumerable(Of System.Windows.Forms.TreeNode)
+        For Each node As System.Windows.Forms.TreeNode In nodes
+            Yield node
+            For Each child As System.Windows.Forms.TreeNode In AllTreeNodes(node.Nodes)
+                Yield child
+            Next
+        Next
+    End Function
 
     Private Function FindRecursive(ByVal givenPath As String, ByVal theNode As System.Windows.Forms.TreeNode) As System.Windows.Forms.TreeNode
         Dim searchNode As System.Windows.Forms.TreeNode
