@@ -293,7 +293,7 @@ errorHandler:
         '             as delimiters when the parameter
         '             is omitted
 
-        Dim stringArray() As Object = Nothing
+        Dim stringArray(0) As Object
         Dim k As String = ""
         Dim count As Integer
         Dim delim As String
@@ -327,7 +327,7 @@ errorHandler:
             End If
         Next
         ' Tokens start at index 1; index 0 is left unset, so "a, b/c" gives Nothing, "a", "b",
-        ' "c".
+        ' "c", and "" gives only the unset index 0.
         Parse = stringArray.Clone
 
     End Function

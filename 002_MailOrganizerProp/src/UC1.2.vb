@@ -205,7 +205,7 @@ ErrHandler:
     iCount = 2
 
 ' Run Now reads only stored settings, so unapplied changes on the page would be ignored.
-If m_isDirty Then
+If m_isDirty And Me.cmdRunNow.Text <> "Cancel" Then
   MsgBox("You must click Apply in order to continue, then you can click on Run Now.", , "Incoming Mail Organizer")
 Else
 
@@ -358,7 +358,7 @@ Else
 
                 sentMailTarget = GetOutlookFolder(moveToFolder2.EntryId, moveToFolder2.StoreId)
                 ' A pick of the Inbox itself is discarded, leaving the item where it is.
-                If sentMailTarget.EntryID = defaultFolder.EntryID Then
+                If Not sentMailTarget Is Nothing AndAlso sentMailTarget.EntryID = defaultFolder.EntryID Then
                   sentMailTarget = Nothing
                 End If
 

@@ -25,8 +25,8 @@ Partial Public Class UC1
     keywordFieldsForm = New frmKeyword
     rep = keywordFieldsForm.ShowMe(grdKeywords.Row, "ADD", sAddContact, sAddFolder, sAddFolder2)
     If rep Then
-      grdKeywords.RowData(iCount - 1) = sAddContact
       grdKeywords.AddItem(sAddContact & vbTab & sAddFolder2 & vbTab & sAddFolder)
+      grdKeywords.RowData(iCount) = sAddContact
     End If
 
 Exit Sub
@@ -46,8 +46,8 @@ Private Sub AddAssociate()
     keywordFieldsForm = New frmAssociateContact
   rep = keywordFieldsForm.ShowMe(grdContacts.Row, "ADD", sAddContact, sAddFolder, sAddFolder2)
   If rep Then
-    grdContacts.RowData(iCount - 1) = sAddContact
     grdContacts.AddItem(sAddContact & vbTab & sAddFolder2 & vbTab & sAddFolder)
+    grdContacts.RowData(iCount) = sAddContact
   End If
 
   Exit Sub

@@ -500,7 +500,7 @@ Dim ret = CYSUtil.YSUtil_MsgBox("Error occurred at line " & CStr(iCount) & ".  R
       iCount = 6
       ' The search is case-insensitive. Names such as "12KeywordFolderCount" do not match because
       ' "Keyword" is followed by "F", not "s".
-      PositionKeywords = InStr(str, "Keywords", CompareMethod.Text)
+      PositionKeywords = InStr(regSettings(i, 0), "Keywords", CompareMethod.Text)
       If PositionKeywords > 0 Then
         ' The name comes first in str, so the text before the match is the rule key. For
         ' "12Keywords = invoice,receipt" the key is "12".
@@ -663,6 +663,8 @@ End Function
 Trap:
 Dim ret As MsgBoxResult
 ret = CYSUtil.YSUtil_MsgBox("Error occurred at line " & CStr(iCount) & ".  Reason: " & Err.Description, MsgBoxStyle.OkOnly, "MailOrganizer.MoveItemToFolder")
+' A copy that was made but not moved would stay beside the original, so it is removed.
+If iCount >= 8 And iCount <= 14 And Not olItemCopy Is Nothing Then olItemCopy.Delete()
 email2 = Nothing
 olItemCopy = Nothing
 End Function
@@ -820,11 +822,12 @@ ret = CYSUtil.YSUtil_MsgBox("Error occurred at line " & CStr(iCount) & ".  Reaso
               End If
             End If
           Next kount
-          ' The loop is left early here, so rcpt is released before exiting.
-          If OK Then
-            rcpt = Nothing
-            Exit For
-          End If
+        End If
+        ' The first recipient that gets the item moved, by name or by address, ends the search.
+        ' The loop is left early here, so rcpt is released before exiting.
+        If OK Then
+          rcpt = Nothing
+          Exit For
         End If
       End If
       rcpt = Nothing
@@ -858,7 +861,7 @@ ret = CYSUtil.YSUtil_MsgBox("Error occurred at line " & CStr(iCount) & ".  Reaso
           str = regSettings(kount, 0) & " = " & regSettings(kount, 1) & vbCrLf
           PositionCompare = CShort(InStr(str, "AssocContactTag", CompareMethod.Text))
           If PositionCompare > 0 Then
-            Call WriteToLog("LookForContacts", "reg entry = " & regSettings(kount, 1) & "  Address = " & itemSmtpAddress)
+            Call WriteToLog("LookForContacts", "reg entry = " & regSettings(kount, 1) & "  Address = " & fromSmtpAddress)
             word = regSettings(kount, 1)
             compareResult = CShort(CYSUtil.YSUtil_Compare(fromEmailName, word))
             If compareResult = 0 Then

@@ -18,6 +18,7 @@ Friend Class frmAssociateContact
     Private m_Contacts As String
     Private m_returnVal As Boolean
     Private m_ChooseContactClicked As Boolean
+    Private m_pickedFolder As MAPI.MAPIFolder
 
     Public Property Host() As Object
         Get
@@ -143,9 +144,6 @@ ErrorHandler:
         Dim ns As MAPI.NameSpace
         Dim selectedFolder As MAPI.MAPIFolder
         Dim FolderText As String
-        Dim FolderEntryId As String
-        Dim FolderStoreId As String
-        Dim RowCount As Integer
 
         MailOrganizerPropRoutines.SetDirty()
 
@@ -156,21 +154,13 @@ ErrorHandler:
         If Not selectedFolder Is Nothing Then
             'just overwrite what is currently in the text box, rather than append
 
-            RowCount = 1
             txtFolderNames.Text = ""
 
-            ' A single folder is kept: the count is forced to 1 and slot 1 is overwritten. These
-            ' settings are written at pick time, so Cancel does not undo them.
-            SaveSetting(YSUtil_GetAppTitle, "MailOrganizer", m_key & m_RowPrefFolderCount, CStr(1))
-
+            ' A single folder is kept: on OK the count is forced to 1 and slot 1 is overwritten, so
+            ' Cancel leaves the stored folder as it was.
             FolderText = FolderPath(selectedFolder)
             m_Folders = FolderText
-
-            SaveSetting(YSUtil_GetAppTitle, "MailOrganizer", m_key & m_RowPrefFolderName & CStr(RowCount), FolderText)
-            FolderEntryId = selectedFolder.EntryID
-            SaveSetting(YSUtil_GetAppTitle, "MailOrganizer", m_key & m_RowPrefFolderEntryId & CStr(RowCount), FolderEntryId)
-            FolderStoreId = selectedFolder.StoreID
-            SaveSetting(YSUtil_GetAppTitle, "MailOrganizer", m_key & m_RowPrefFolderStoreId & CStr(RowCount), FolderStoreId)
+            m_pickedFolder = selectedFolder
 
             txtFolderNames.Text = FolderText
 
@@ -198,6 +188,9 @@ ErrorHandler:
         Dim i As Short
         Dim Lower As Integer
         Dim Upper As Integer
+        Dim RowCount As Integer
+        Dim FolderEntryId As String
+        Dim FolderStoreId As String
 
         ' The empty-field checks apply only in ADD mode.
         If (m_viewType = "ADD") Then
@@ -247,6 +240,16 @@ ErrorHandler:
             Next i
         End If
 
+        If Not m_pickedFolder Is Nothing Then
+            RowCount = 1
+            SaveSetting(YSUtil_GetAppTitle, "MailOrganizer", m_key & m_RowPrefFolderCount, CStr(1))
+            SaveSetting(YSUtil_GetAppTitle, "MailOrganizer", m_key & m_RowPrefFolderName & CStr(RowCount), m_Folders)
+            FolderEntryId = m_pickedFolder.EntryID
+            SaveSetting(YSUtil_GetAppTitle, "MailOrganizer", m_key & m_RowPrefFolderEntryId & CStr(RowCount), FolderEntryId)
+            FolderStoreId = m_pickedFolder.StoreID
+            SaveSetting(YSUtil_GetAppTitle, "MailOrganizer", m_key & m_RowPrefFolderStoreId & CStr(RowCount), FolderStoreId)
+        End If
+
         m_returnVal = True
 
         Me.Close()
@@ -256,6 +259,7 @@ ErrorHandler:
 
     Private Sub ContactButton_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ContactButton.Click
         Dim lvlist() As Object
+        Dim lvtags() As String
         Dim j As Integer
         Dim lvitem As String
 
@@ -272,14 +276,19 @@ ErrorHandler:
         ContactNameText = ""
         ContactTagText = ""
 
-        ' Set before the picker opens, so OK skips parsing the text box even if the picker returns
-        ' nothing.
-        m_ChooseContactClicked = True
-
         bHaveExistingValues = False
         If ContactName.Text <> "" Then
             lvlist = MailOrganizerPropRoutines.Parse(ContactName.Text, ";")
             bHaveExistingValues = True
+            ' The address stored for each listed entry, found by its name before the picked entries
+            ' take the first slots; a typed name stands as its own address.
+            ReDim lvtags(UBound(lvlist))
+            For j = 1 To UBound(lvlist)
+                lvtags(j) = Trim(lvlist(j))
+                For x = CInt(GetSetting(YSUtil_GetAppTitle, "MailOrganizer", m_key & "AssocContactCount", "0")) To 1 Step -1
+                    If GetSetting(YSUtil_GetAppTitle, "MailOrganizer", m_key & m_RowPrefContactName & x, "") = Trim(lvlist(j)) Then lvtags(j) = GetSetting(YSUtil_GetAppTitle, "MailOrganizer", m_key & m_RowPrefContactTag & x, lvtags(j))
+                Next x
+            Next j
         End If
 
         t = CreateObject("SSOutlook.SSMAPIUtils")
@@ -287,6 +296,9 @@ ErrorHandler:
         If SafeRecips IsNot Nothing Then
 
             If SafeRecips.Count > 0 Then
+                ' Set once the picker returns entries, so OK then skips parsing the text box; a
+                ' cancelled picker leaves the typed names to OK.
+                m_ChooseContactClicked = True
                 ContactNameText = ContactName.Text
                 ContactTagText = CStr(ContactName.Tag)
 
@@ -338,11 +350,11 @@ ErrorHandler:
                 RowCount = RowCount + UBound(lvlist)
 
                 For j = 1 To UBound(lvlist)
-                    lvitem = lvlist(j)
+                    lvitem = Trim(lvlist(j))
                     ' Existing entries are renumbered after the picked ones: 2 picked and 3
                     ' existing gives suffixes 3, 4 and 5, and a count of 5.
                     SaveSetting(YSUtil_GetAppTitle, "MailOrganizer", m_key & m_RowPrefContactName & CStr(j + (x - 1)), lvitem)
-                    SaveSetting(YSUtil_GetAppTitle, "MailOrganizer", m_key & m_RowPrefContactTag & CStr(j + (x - 1)), lvitem)
+                    SaveSetting(YSUtil_GetAppTitle, "MailOrganizer", m_key & m_RowPrefContactTag & CStr(j + (x - 1)), lvtags(j))
                 Next j
 
             End If
