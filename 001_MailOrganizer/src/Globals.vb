@@ -4,7 +4,7 @@ Option Explicit On
 Imports Outlook = Microsoft.Office.Interop.Outlook
 Imports Redemption
 
-Module Global_Renamed
+Module Globals
 
     Public Const m_section As String = "MailOrganizer"
     Public Const m_friendlyName As String = "Incoming Mail Organizer"

@@ -62,7 +62,7 @@ Public Partial Class frmNewOutlookFolder
     ''' FolderTypeName and FolderParentName are copied to the labels only here, so set them before
     ''' ShowIt; later changes are not shown.
     ''' </summary>
-    Private Sub frmNewOutlookFolder2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmNewOutlookFolder_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Call InitializeComponent()
 
         lblNewOutlookFolderHolds.Text = m_folderTypeName
