@@ -38,7 +38,7 @@ Public Class CMailOrganizer
     ByVal lpDirectory As String, _
     ByVal nShowCmd As Integer) As Integer
 
-  Private Sub Class_Terminate_Renamed()
+  Private Sub Class_Terminate()
     m_engine = Nothing
   End Sub
 
@@ -79,7 +79,7 @@ Public Class CMailOrganizer
 
     ' Only the first engine passed in is kept. A later startup call does not replace it.
     If m_engine Is Nothing Then
-      m_engine = CType(Engine, IEngineAPI)
+      m_engine = Engine
     End If
 
     ' The add-in ID is rewritten to the registry on every startup.
@@ -139,7 +139,6 @@ PROC_ERR:
       Dim [nameSpace] As Outlook.NameSpace = theApp.GetNamespace("MAPI")
       Dim myFolder As Outlook.MAPIFolder
       Dim theInbox As Outlook.MAPIFolder
-      Dim dummy As Integer
 
       myFolder = [nameSpace].GetDefaultFolder(Outlook.OlDefaultFolders.olFolderOutbox)
       m_outboxFolderEntryId = myFolder.EntryID
@@ -151,7 +150,7 @@ PROC_ERR:
       m_inboxFolderStoreId = theInbox.StoreID
 
       ' The subscription result is ignored, and a failure here is only reported through PROC_ERR.
-      dummy = m_engine.YSSubscribeToItemEvent(Me, EventSelectors.EventSelectorType.esOlItemAdd, theInbox.EntryID, theInbox.StoreID)
+      m_engine.YSSubscribeToItemEvent(Me, EventSelectors.EventSelectorType.esOlItemAdd, theInbox.EntryID, theInbox.StoreID)
 
       myFolder = Nothing
       theInbox = Nothing
@@ -223,7 +222,7 @@ PROC_ERR:
       mailItem.Close(Outlook.OlInspectorClose.olPromptForSave)
       Dim item As New CProcessOneItem
       item.olApp = theApp
-      Dim ret As Boolean = item.MoveIt(mailItem, folder.EntryId, folder.StoreId, "CloseAndFileButton")
+      item.MoveIt(mailItem, folder.EntryId, folder.StoreId, "CloseAndFileButton")
     End If
 
     folder = Nothing
@@ -257,7 +256,7 @@ PROC_ERR:
       If folderEntryId = m_inboxFolderEntryId And folderStoreId = m_inboxFolderStoreId Then
         Dim processor As New CProcessOneItem
         processor.olApp = m_engine.olApp
-        Dim ret As Boolean = processor.ProcessReceivedItem(Item)
+        processor.ProcessReceivedItem(Item)
         processor = Nothing
       End If
     End If
