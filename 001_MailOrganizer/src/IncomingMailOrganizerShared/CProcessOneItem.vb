@@ -19,7 +19,7 @@ Public Class CProcessOneItem
         End Set
     End Property
 
-    Private Sub Class_Terminate_Renamed()
+    Private Sub Class_Terminate()
         m_olItem = Nothing
         m_olApp = Nothing
     End Sub
@@ -33,19 +33,18 @@ Public Class CProcessOneItem
     Public Function ProcessReceivedItem(ByRef olItem As Object) As Boolean
         On Error GoTo PROC_ERR
 
-        Dim MONode As Integer	'MailOrganizer Setting being examined
-        Dim SearchAction As Short
+        Dim stepMode As Integer	'the mode set in the order slot being examined
+        Dim orderSlot As Short
         Dim listOfFolders As Collection     'a list of SSFolder objects
-        Dim rtn As Integer
+        Dim atLine As Integer
         Dim nextLine As Boolean
         Dim olSSFolder As ElnetoShared.CFolder
         Dim olFolder As Outlook.MAPIFolder
         Dim oApp As Outlook.Application
 
-        ' rtn is a checkpoint shown as a "line" in the error box, not a real line number. Keep
+        ' atLine is a checkpoint shown as a "line" in the error box, not a real line number. Keep
         ' each value distinct so a report points to one step.
-        rtn = 2
-        rtn = 2
+        atLine = 2
         m_AddItemToList = False
         m_AlreadySetMsgFolder = False
 
@@ -55,26 +54,26 @@ Public Class CProcessOneItem
         m_order3 = CInt(GetSetting(ElnetoShared.CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", "Order3", CStr(-1)))
         m_order4 = CInt(GetSetting(ElnetoShared.CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", "Order4", CStr(-1)))
 
-        For SearchAction = 1 To 4
-            If SearchAction = 1 Then MONode = CInt(m_order1)
-            If SearchAction = 2 Then MONode = CInt(m_order2)
-            If SearchAction = 3 Then MONode = CInt(m_order3)
-            If SearchAction = 4 Then MONode = CInt(m_order4)
+        For orderSlot = 1 To 4
+            If orderSlot = 1 Then stepMode = CInt(m_order1)
+            If orderSlot = 2 Then stepMode = CInt(m_order2)
+            If orderSlot = 3 Then stepMode = CInt(m_order3)
+            If orderSlot = 4 Then stepMode = CInt(m_order4)
 
-            rtn = 4
+            atLine = 4
             nextLine = False
             Dim item As New ElnetoShared.CExtendedMAPIProperties
-            rtn = 6
-            If MONode = 1 Then
+            atLine = 6
+            If stepMode = m_confirmationMode Then
                 If CBool(GetSetting(ElnetoShared.CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", "PromptOutlookFolder", CStr(False))) = True Then
-                    rtn = 8
+                    atLine = 8
                     listOfFolders = New Collection
                     oApp = m_olApp
 
                     olSSFolder = PickOutlookFolder(oApp, olItem)
 
                     If olSSFolder IsNot Nothing Then
-                        rtn = 15
+                        atLine = 15
                         olFolder = GetOutlookFolder(oApp, olSSFolder.EntryId, olSSFolder.StoreId)
                         WriteToLog("ProcessReceivedItem", "Outlook Folder: " & olFolder?.Name)
                     End If
@@ -84,7 +83,7 @@ Public Class CProcessOneItem
                 ' olFolder is cleared at the end of every pass. With the prompt off, or nothing
                 ' picked, this block is skipped and the next slot runs.
                 If olFolder IsNot Nothing Then
-                    rtn = 10
+                    atLine = 10
                     ' When the picked folder is the one in m_inboxFolderEntryId, the item stays
                     ' put but still counts as handled, so no later step runs.
                     If olFolder.EntryID <> m_inboxFolderEntryId Then
@@ -97,15 +96,15 @@ Public Class CProcessOneItem
                 listOfFolders = Nothing
 
             End If
-            If MONode = 2 Then
+            If stepMode = m_keywordMode Then
                 If nextLine = False Then
-                    rtn = 28
+                    atLine = 28
                     nextLine = ScanForKeywords(olItem)
                 End If
             End If
-            If MONode = 3 Then
+            If stepMode = m_associateContactsMode Then
                 If nextLine = False Then
-                    rtn = 30
+                    atLine = 30
                     nextLine = LookForContacts(olItem)
                 End If
             End If
@@ -113,59 +112,59 @@ Public Class CProcessOneItem
         Next
         Return True
 PROC_ERR:
-        ElnetoShared.CYSUtil.YSUtil_MsgBox("Error occurred at line " & rtn & ".  Reason: " & Err.Description, MsgBoxResult.Ok, "MailOrganizer.ProcessReceivedItem")
+        ElnetoShared.CYSUtil.YSUtil_MsgBox("Error occurred at line " & atLine & ".  Reason: " & Err.Description, MsgBoxResult.Ok, "MailOrganizer.ProcessReceivedItem")
     End Function
 
     Private Function ScanForKeywords(ByRef olItem As Object) As Boolean
         On Error GoTo PROC_ERR
-        Dim AllAreaNames As Object
+        Dim allSettings As Object
         Dim emailText As String
         Dim i As Integer
         Dim key As String
-        Dim valueList As String
+        Dim settingLine As String
         Dim Keywords As ElnetoShared.CKeywords
-        Dim MoveItems As Object
-        Dim MONode As Short
+        Dim safeItem As Object
+        Dim settingIndex As Short
         Dim match As Boolean
-        Dim KWItem As String
-        Dim KWnum As Integer
-        Dim pmin As Int16
+        Dim phrase As String
+        Dim matchCount As Integer
+        Dim keywordsPos As Int16
 
         match = False
         ' GetAllSettings gives a two-column array: column 0 holds the value name, column 1 the
         ' data. When the section has no values it returns Nothing, and UBound then raises into
         ' PROC_ERR.
-        AllAreaNames = GetAllSettings(ElnetoShared.CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer")
+        allSettings = GetAllSettings(ElnetoShared.CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer")
         'Loop for each assoc name in MailOrganizer with Key name value
-        For MONode = 0 To CShort(UBound(AllAreaNames, 1))
+        For settingIndex = 0 To CShort(UBound(allSettings, 1))
             'Get the Key value
-            valueList = AllAreaNames(MONode, 0) & " = " & AllAreaNames(MONode, 1) & vbNewLine
+            settingLine = allSettings(settingIndex, 0) & " = " & allSettings(settingIndex, 1) & vbNewLine
             ' Every setting whose name contains "Keywords" is a rule, and the text before it is
             ' the rule key. Example: "InvoicesKeywords" gives key "Invoices". The per-key
             ' "KeywordFolder..." entries contain "Keyword" but not "Keywords", so they are not
             ' taken as rules.
-            pmin = CShort(InStr(AllAreaNames(MONode, 0), "Keywords"))
-            If (pmin > 0) Then
-                key = Left(valueList, pmin - 1)
+            keywordsPos = CShort(InStr(allSettings(settingIndex, 0), "Keywords"))
+            If (keywordsPos > 0) Then
+                key = Left(settingLine, keywordsPos - 1)
                 'Load the Keyword values into a list
-                valueList = AllAreaNames(MONode, 1)
+                settingLine = allSettings(settingIndex, 1)
                 Keywords = New ElnetoShared.CKeywords
-                Keywords.KeywordList = valueList
+                Keywords.KeywordList = settingLine
                 Keywords.KeywordListDelimiter = ","
 
-                MoveItems = CreateObject("SSOutlook.SSSafeMailItem")
-                MoveItems.Item = olItem
+                safeItem = CreateObject("SSOutlook.SSSafeMailItem")
+                safeItem.Item = olItem
                 ' The space keeps the last subject word and the first body word apart, so \b does
                 ' not see them as one word.
-                emailText = MoveItems.Subject & " " & MoveItems.Body
-                WriteToLog("ScanForKeywords", "Len(email.body): " & Len(MoveItems.Body))
+                emailText = safeItem.Subject & " " & safeItem.Body
+                WriteToLog("ScanForKeywords", "Len(email.body): " & Len(safeItem.Body))
                 'Loop for keywords
                 For i = 1 To Keywords.PhraseCount()
-                    KWItem = Keywords.PhraseItem(i)
-                    KWnum = FindRegularExpressionMatch(emailText, KWItem)
-                    WriteToLog("ScanForKeywords", "Looking for '" & KWItem & "'; Result: " & KWnum)
+                    phrase = Keywords.PhraseItem(i)
+                    matchCount = FindRegularExpressionMatch(emailText, phrase)
+                    WriteToLog("ScanForKeywords", "Looking for '" & phrase & "'; Result: " & matchCount)
                     'If a match is found then move the email to the appropriate folder
-                    If KWnum Then
+                    If matchCount Then
                         ' One hit is enough to try filing. If filing reports False, the remaining
                         ' phrases are still tested and can call KeywordsMoveToFolder again for the
                         ' same key.
@@ -174,7 +173,7 @@ PROC_ERR:
                     End If
                 Next
                 Keywords = Nothing
-                MoveItems = Nothing
+                safeItem = Nothing
             End If
             If match Then Exit For
         Next
@@ -236,7 +235,7 @@ PROC_ERR:
          , Optional ByRef separatorType As sepType = sepType.spacesSymbolsCtrlAndDigits, Optional ByRef Separator As String = vbNullString) As Integer
         Dim loc As Integer      'stores the location of the non-trimmed word...the actual spot
         Dim atLoc As Integer    'stores the location offset from "Start" of the current location
-        Dim EmDash As Short     'compare asc to the separator character
+        Dim neighbourCode As Short     'compare asc to the separator character
         'set loc to same location as the start of Source
         atLoc = Start - 1
         Do
@@ -244,13 +243,13 @@ PROC_ERR:
             If atLoc = 0 Then Exit Do
 
             'check that word appears at start of string or after a space
-            If atLoc > 1 Then EmDash = CShort(Asc(UCase(Mid(Source, atLoc - 1, 1)))) Else EmDash = 32
-            If IsValidChar(EmDash, separatorType, Separator) Then
+            If atLoc > 1 Then neighbourCode = CShort(Asc(UCase(Mid(Source, atLoc - 1, 1)))) Else neighbourCode = 32
+            If IsValidChar(neighbourCode, separatorType, Separator) Then
 
                 'check that word is at end of string or before a space
                 'UCase(mid(source...) is there so XP handles the ellipsis character
-                EmDash = CShort(Asc((UCase(Mid(Source, atLoc + Len(find), 1)) & " ")))
-                If IsValidChar(EmDash, separatorType, Separator) Then
+                neighbourCode = CShort(Asc((UCase(Mid(Source, atLoc + Len(find), 1)) & " ")))
+                If IsValidChar(neighbourCode, separatorType, Separator) Then
                     loc = atLoc
                     Exit Do
                 End If
@@ -258,33 +257,33 @@ PROC_ERR:
         Loop
         Return loc
     End Function
-    Private Function IsValidChar(ByRef char_Renamed As Short, ByRef separatorType As sepType, ByRef Separator As String) As Boolean
-        'Return true if char_Renamed is in separatorType.  ControlChars and digits have to be treated
+    Private Function IsValidChar(ByRef charCode As Short, ByRef separatorType As sepType, ByRef Separator As String) As Boolean
+        'Return true if charCode is in separatorType.  ControlChars and digits have to be treated
         'specially here because they are not returned as symbols by asc.
-        Dim charCode As Short
+        Dim charClass As Short
         If separatorType = sepType.specialSep Then
             ' With specialSep only the first character of Separator counts, compared after UCase.
             ' Separator must not be empty, because Asc raises on an empty string.
-            IsValidChar = (char_Renamed = Asc(UCase(Separator)))
+            IsValidChar = (charCode = Asc(UCase(Separator)))
         Else
             ' Case order matters: codes above 90 and below 48 are caught as symbols before the
             ' digit test, so "Is < 58" only sees 48-57 and "Is < 65" only sees 58-64. Letters
             ' 65-90 get 0 and are never separators.
-            Select Case char_Renamed
+            Select Case charCode
                 Case Is < 32 'Make sure Control characters arent treated as symbols
-                    charCode = 4
+                    charClass = 4
                 Case Is = 32
-                    charCode = 1
+                    charClass = 1
                 Case Is < 48, Is > 90
-                    charCode = 2
+                    charClass = 2
                 Case Is < 58 'find out if its a digit.
-                    charCode = 8
+                    charClass = 8
                 Case Is < 65 'Make sure symbols after digits arent treated as digits
-                    charCode = 2
+                    charClass = 2
                 Case Else
-                    charCode = 0
+                    charClass = 0
             End Select
-            IsValidChar = ((charCode And separatorType) <> 0)
+            IsValidChar = ((charClass And separatorType) <> 0)
         End If
     End Function
     ''' <summary>
@@ -306,27 +305,25 @@ PROC_ERR:
     Private Function KeywordsMoveToFolder(ByRef Key As String, ByRef olItem As Object) As Boolean
         On Error GoTo PROC_ERR
         Dim EntryID As String
-        Dim Value As String
-        Dim keyNum As Int16
-        Dim Action As Int16
+        Dim folderCount As Int16
+        Dim folderIndex As Int16
         Dim StoreID As String
-        Dim rtn As Integer
+        Dim atLine As Integer
 
-        rtn = 2
+        atLine = 2
         KeywordsMoveToFolder = False   'make a good guess that it will not return successfully
 
-        keyNum = CShort(GetSetting(ElnetoShared.CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", Key & "KeywordFolderCount", "0"))
-        For Action = 1 To keyNum
-            Value = GetSetting(ElnetoShared.CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", Key & "KeywordFolderName" & Action, "0")
-            EntryID = GetSetting(ElnetoShared.CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", Key & "KeywordFolderEntryId" & Action, "0")
-            StoreID = GetSetting(ElnetoShared.CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", Key & "KeywordFolderStoreId" & Action, "0")
-            rtn = 4
+        folderCount = CShort(GetSetting(ElnetoShared.CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", Key & "KeywordFolderCount", "0"))
+        For folderIndex = 1 To folderCount
+            EntryID = GetSetting(ElnetoShared.CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", Key & "KeywordFolderEntryId" & folderIndex, "0")
+            StoreID = GetSetting(ElnetoShared.CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", Key & "KeywordFolderStoreId" & folderIndex, "0")
+            atLine = 4
             If MoveIt(olItem, EntryID, StoreID, "KeywordsMoveToFolder") Then KeywordsMoveToFolder = True
         Next
         Exit Function
 
 PROC_ERR:
-        ElnetoShared.CYSUtil.YSUtil_MsgBox("Error occurred at line " & rtn & ".  Reason: " & Err.Description, MsgBoxResult.Ok, "MailOrganizer.KeywordsMoveToFolder")
+        ElnetoShared.CYSUtil.YSUtil_MsgBox("Error occurred at line " & atLine & ".  Reason: " & Err.Description, MsgBoxResult.Ok, "MailOrganizer.KeywordsMoveToFolder")
 
     End Function
     ''' <summary>
@@ -337,21 +334,21 @@ PROC_ERR:
     Private Function LookForContacts(ByRef olItem As Object) As Boolean
         On Error GoTo PROC_ERR
 
-        Dim AllAreaNames As Object
-        Dim cFerr As Short
-        Dim cMoveItems As Redemption.SafeMailItem
-        Dim cName As String
-        Dim cValue As String
-        Dim fPt1 As String
-        Dim MoveCopyItem As Boolean
-        Dim MoveIt As Boolean
-        Dim MONode As Short
-        Dim Ns As Short
+        Dim allSettings As Object
+        Dim keyEnd As Short
+        Dim safeItem As Redemption.SafeMailItem
+        Dim storedValue As String
+        Dim settingLine As String
+        Dim firstChar As String
+        Dim firstTime As Boolean
+        Dim moved As Boolean
+        Dim settingIndex As Short
+        Dim compareResult As Short
         Dim toAddress As String
         Dim toDisplayName As String
         Dim i As Integer
-        Dim rtn As Integer
-        Dim sID As String
+        Dim atLine As Integer
+        Dim smtpAddress As String
 
         Dim colRecips As Redemption.SafeRecipients
         Dim rec As Redemption.SafeRecipient
@@ -359,23 +356,23 @@ PROC_ERR:
         Dim processItem As Boolean
 
         LookForContacts = False 'make a good guess that it will not return successfully
-        MoveIt = False
+        moved = False
 
 
-        rtn = 2
+        atLine = 2
 
-        cMoveItems = CreateObject("SSOutlook.SSSafeMailItem")
-        cMoveItems.Item = olItem
+        safeItem = CreateObject("SSOutlook.SSSafeMailItem")
+        safeItem.Item = olItem
 
-        rtn = 4
-        toAddress = cMoveItems.SenderEmailAddress
-        toDisplayName = cMoveItems.SenderName
+        atLine = 4
+        toAddress = safeItem.SenderEmailAddress
+        toDisplayName = safeItem.SenderName
         WriteToLog("LookForContacts", "Examining From: " & toDisplayName & " [" & toAddress & "]")
 
         'Some mail systems wrap the display name in '
-        rtn = 6
-        fPt1 = Left(toDisplayName, 1)
-        If fPt1 = "'" Then
+        atLine = 6
+        firstChar = Left(toDisplayName, 1)
+        If firstChar = "'" Then
             ' The first and last characters are both dropped: "'Sales Desk'" becomes "Sales Desk".
             ' A name that is only "'" gives Mid a length of -1, which raises and ends in PROC_ERR.
             toDisplayName = Mid(toDisplayName, 2, Len(toDisplayName) - 2)
@@ -383,75 +380,75 @@ PROC_ERR:
         End If
 
         'begin loop for each assoc name in MailOrganizer's database
-        rtn = 12
-        AllAreaNames = GetAllSettings(ElnetoShared.CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer")
-        For MONode = 0 To CShort(UBound(AllAreaNames, 1))
+        atLine = 12
+        allSettings = GetAllSettings(ElnetoShared.CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer")
+        For settingIndex = 0 To CShort(UBound(allSettings, 1))
             'find Name='a string' in whole string
-            cValue = AllAreaNames(MONode, 0) & " = " & AllAreaNames(MONode, 1) & vbNewLine
-            cFerr = InStr(cValue, "AssocContactName")
+            settingLine = allSettings(settingIndex, 0) & " = " & allSettings(settingIndex, 1) & vbNewLine
+            keyEnd = InStr(settingLine, "AssocContactName")
             'If name is present in entry then
-            If (cFerr > 0) Then
-                WriteToLog("LookForContacts", "Reg entry: " & AllAreaNames(MONode, 1) & "; Looking for name: " & toDisplayName)
-                cName = AllAreaNames(MONode, 1)
+            If (keyEnd > 0) Then
+                WriteToLog("LookForContacts", "Reg entry: " & allSettings(settingIndex, 1) & "; Looking for name: " & toDisplayName)
+                storedValue = allSettings(settingIndex, 1)
                 ' A value containing "*" is compared through YSUtil_Compare. Otherwise the name
-                ' must equal the value ignoring case. When it does not, Ns still holds InStr's 0,
-                ' which is what makes the entry fall through.
-                Ns = InStr(1, cName, "*", CompareMethod.Text)
-                If (Ns <> 0) Then
-                    Ns = CShort(ElnetoShared.CYSUtil.YSUtil_Compare(toDisplayName, cName))
-                ElseIf toDisplayName.Equals(cName, StringComparison.CurrentCultureIgnoreCase) Then
-                    Ns = 1
+                ' must equal the value ignoring case. When it does not, compareResult still holds
+                ' InStr's 0, which is what makes the entry fall through.
+                compareResult = InStr(1, storedValue, "*", CompareMethod.Text)
+                If (compareResult <> 0) Then
+                    compareResult = CShort(ElnetoShared.CYSUtil.YSUtil_Compare(toDisplayName, storedValue))
+                ElseIf toDisplayName.Equals(storedValue, StringComparison.CurrentCultureIgnoreCase) Then
+                    compareResult = 1
                 End If
-                WriteToLog("LookForContacts", "Result: " & CStr(Ns))
-                If (Ns <> 0) Then
+                WriteToLog("LookForContacts", "Result: " & CStr(compareResult))
+                If (compareResult <> 0) Then
                     'key contains name of OL folder name under Received folder
-                    cValue = Left(cValue, cFerr - 1)
-                    WriteToLog("LookForContacts", "Key = " & cValue)
-                    rtn = 14
-                    MoveIt = ContactMoveToFolder(cValue, olItem, MoveCopyItem)
-                    If MoveIt Then Exit For
+                    settingLine = Left(settingLine, keyEnd - 1)
+                    WriteToLog("LookForContacts", "Key = " & settingLine)
+                    atLine = 14
+                    moved = ContactMoveToFolder(settingLine, olItem, firstTime)
+                    If moved Then Exit For
                     'name not found in item so try senders email address
-                    MoveCopyItem = False
+                    firstTime = False
                 End If
             End If
         Next
 
-        If MoveIt = False Then
-            rtn = 16
+        If moved = False Then
+            atLine = 16
             WriteToLog("LookForContacts", "SMTP Address: " & toAddress)
-            AllAreaNames = GetAllSettings(ElnetoShared.CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer")
-            rtn = 18
-            For MONode = 0 To CShort(UBound(AllAreaNames, 1))
-                cValue = AllAreaNames(MONode, 0) & " = " & AllAreaNames(MONode, 1) & vbNewLine
-                cFerr = InStr(cValue, "AssocContactTag")
+            allSettings = GetAllSettings(ElnetoShared.CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer")
+            atLine = 18
+            For settingIndex = 0 To CShort(UBound(allSettings, 1))
+                settingLine = allSettings(settingIndex, 0) & " = " & allSettings(settingIndex, 1) & vbNewLine
+                keyEnd = InStr(settingLine, "AssocContactTag")
                 'If email address is present in entry then
-                If (cFerr > 0) Then
-                    WriteToLog("LookForContacts", "reg entry = " & AllAreaNames(MONode, 1) & "  Address = " & toAddress)
-                    cName = AllAreaNames(MONode, 1)
-                    Ns = CShort(ElnetoShared.CYSUtil.YSUtil_Compare(toAddress, cName))
-                    If (Ns <> 0) Then
+                If (keyEnd > 0) Then
+                    WriteToLog("LookForContacts", "reg entry = " & allSettings(settingIndex, 1) & "  Address = " & toAddress)
+                    storedValue = allSettings(settingIndex, 1)
+                    compareResult = CShort(ElnetoShared.CYSUtil.YSUtil_Compare(toAddress, storedValue))
+                    If (compareResult <> 0) Then
                         'key contains name of OL folder name under Received folder
-                        cValue = Left(cValue, cFerr - 1)
-                        WriteToLog("LookForContacts", "Key = " & cValue)
-                        rtn = 20
-                        MoveIt = ContactMoveToFolder(cValue, olItem, MoveCopyItem)
-                        If MoveIt Then Exit For
-                        MoveCopyItem = False
+                        settingLine = Left(settingLine, keyEnd - 1)
+                        WriteToLog("LookForContacts", "Key = " & settingLine)
+                        atLine = 20
+                        moved = ContactMoveToFolder(settingLine, olItem, firstTime)
+                        If moved Then Exit For
+                        firstTime = False
                     End If
                 End If
             Next
         End If
 
-        If MoveIt = False Then
+        If moved = False Then
             'If no matches to the Sender, then check the CC and BCC recipients
-            rtn = 42
-            colRecips = cMoveItems.Recipients
+            atLine = 42
+            colRecips = safeItem.Recipients
             WriteToLog("LookForContacts", "Num of  Recips are = " & CStr(colRecips.Count))
-            rtn = 46
+            atLine = 46
             ignoreCC = CInt(GetSetting(ElnetoShared.CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", "IgnoreCC", CStr(0)))
-            MoveCopyItem = True
+            firstTime = True
             For i = 1 To colRecips.Count
-                rtn = 48
+                atLine = 48
                 rec = colRecips.Item(i)
                 'If rec is matching type then skip it
                 processItem = True
@@ -464,78 +461,78 @@ PROC_ERR:
                     End If
                 End If
                 If processItem Then
-                    rtn = 50
+                    atLine = 50
                     toDisplayName = rec.Name
                     WriteToLog("LookForContacts", "toDisplayName = " & toDisplayName)
 
                     'Some mail systems wrap the display name in '
-                    fPt1 = Left(toDisplayName, 1)
-                    If fPt1 = "'" Then
+                    firstChar = Left(toDisplayName, 1)
+                    If firstChar = "'" Then
                         toDisplayName = Mid(toDisplayName, 2, Len(toDisplayName) - 2)
                         WriteToLog("LookForContacts", "toDisplayName = " & toDisplayName)
                     End If
 
                     'begin loop for each assoc name in MailOrganizer's database
-                    AllAreaNames = GetAllSettings(ElnetoShared.CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer")
-                    rtn = 52
-                    For MONode = 0 To CShort(UBound(AllAreaNames, 1))
+                    allSettings = GetAllSettings(ElnetoShared.CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer")
+                    atLine = 52
+                    For settingIndex = 0 To CShort(UBound(allSettings, 1))
                         'find Name='a string' in whole string
-                        cValue = AllAreaNames(MONode, 0) & " = " & AllAreaNames(MONode, 1) & vbNewLine
-                        cFerr = InStr(cValue, "AssocContactName")
+                        settingLine = allSettings(settingIndex, 0) & " = " & allSettings(settingIndex, 1) & vbNewLine
+                        keyEnd = InStr(settingLine, "AssocContactName")
                         'If name is present in entry then
-                        If (cFerr > 0) Then
-                            WriteToLog("LookForContacts", "Reg entry: " & AllAreaNames(MONode, 1) & "; Looking for name: " & toDisplayName)
-                            cName = AllAreaNames(MONode, 1)
-                            Ns = InStr(1, cName, "*", CompareMethod.Text)
-                            If (Ns <> 0) Then
-                                Ns = CShort(ElnetoShared.CYSUtil.YSUtil_Compare(toDisplayName, cName))
-                            ElseIf toDisplayName.Equals(cName, StringComparison.CurrentCultureIgnoreCase) Then
-                                Ns = 1
+                        If (keyEnd > 0) Then
+                            WriteToLog("LookForContacts", "Reg entry: " & allSettings(settingIndex, 1) & "; Looking for name: " & toDisplayName)
+                            storedValue = allSettings(settingIndex, 1)
+                            compareResult = InStr(1, storedValue, "*", CompareMethod.Text)
+                            If (compareResult <> 0) Then
+                                compareResult = CShort(ElnetoShared.CYSUtil.YSUtil_Compare(toDisplayName, storedValue))
+                            ElseIf toDisplayName.Equals(storedValue, StringComparison.CurrentCultureIgnoreCase) Then
+                                compareResult = 1
                             End If
-                            WriteToLog("LookForContacts", "Result: " & CStr(Ns))
-                            If (Ns <> 0) Then
+                            WriteToLog("LookForContacts", "Result: " & CStr(compareResult))
+                            If (compareResult <> 0) Then
                                 'key contains name of OL folder name under Received folder
-                                cValue = Left(cValue, cFerr - 1)
-                                WriteToLog("LookForContacts", "Key = " & cValue)
-                                rtn = 54
-                                MoveIt = ContactMoveToFolder(cValue, olItem, MoveCopyItem)
-                                If MoveIt Then Exit For
+                                settingLine = Left(settingLine, keyEnd - 1)
+                                WriteToLog("LookForContacts", "Key = " & settingLine)
+                                atLine = 54
+                                moved = ContactMoveToFolder(settingLine, olItem, firstTime)
+                                If moved Then Exit For
                                 'name not found in item so try senders email address
-                                MoveCopyItem = False
+                                firstTime = False
                             End If
                         End If
                     Next
 
-                    If MoveIt = False Then
-                        rtn = 56
+                    If moved = False Then
+                        atLine = 56
                         ' Recipients are compared by resolved SMTP address, while the sender check
                         ' uses SenderEmailAddress unchanged.
-                        sID = GetRecipientSMTPAddress(rec)
-                        WriteToLog("LookForContacts", "SMTP Address: " & sID)
-                        AllAreaNames = GetAllSettings(ElnetoShared.CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer")
-                        rtn = 58
-                        For MONode = 0 To CShort(UBound(AllAreaNames, 1))
-                            cValue = AllAreaNames(MONode, 0) & " = " & AllAreaNames(MONode, 1) & vbNewLine
-                            cFerr = InStr(cValue, "AssocContactTag")
+                        smtpAddress = GetRecipientSMTPAddress(rec)
+                        WriteToLog("LookForContacts", "SMTP Address: " & smtpAddress)
+                        allSettings = GetAllSettings(ElnetoShared.CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer")
+                        atLine = 58
+                        For settingIndex = 0 To CShort(UBound(allSettings, 1))
+                            settingLine = allSettings(settingIndex, 0) & " = " & allSettings(settingIndex, 1) & vbNewLine
+                            keyEnd = InStr(settingLine, "AssocContactTag")
                             'If email address is present in entry then
-                            If (cFerr > 0) Then
-                                WriteToLog("LookForContacts", "reg entry = " & AllAreaNames(MONode, 1) & "  Address = " & sID)
-                                cName = AllAreaNames(MONode, 1)
-                                Ns = CShort(ElnetoShared.CYSUtil.YSUtil_Compare(sID, cName))
-                                If (Ns <> 0) Then
+                            If (keyEnd > 0) Then
+                                WriteToLog("LookForContacts", "reg entry = " & allSettings(settingIndex, 1) & "  Address = " & smtpAddress)
+                                storedValue = allSettings(settingIndex, 1)
+                                compareResult = CShort(ElnetoShared.CYSUtil.YSUtil_Compare(smtpAddress, storedValue))
+                                If (compareResult <> 0) Then
                                     'key contains name of OL folder name under Received folder
-                                    cValue = Left(cValue, cFerr - 1)
-                                    WriteToLog("LookForContacts", "Key = " & cValue)
-                                    rtn = 60
-                                    MoveIt = ContactMoveToFolder(cValue, olItem, MoveCopyItem)
-                                    If MoveIt Then Exit For
+                                    settingLine = Left(settingLine, keyEnd - 1)
+                                    WriteToLog("LookForContacts", "Key = " & settingLine)
+                                    atLine = 60
+                                    moved = ContactMoveToFolder(settingLine, olItem, firstTime)
+                                    If moved Then Exit For
                                     'name not found in item so try senders SMTP email address
-                                    MoveCopyItem = False
+                                    firstTime = False
                                 End If
                             End If
                         Next
                         ' The first recipient that gets the item filed ends the recipient scan.
-                        If MoveIt = True Then
+                        If moved = True Then
                             rec = Nothing
                             Exit For
                         End If
@@ -545,9 +542,9 @@ PROC_ERR:
             Next i
         End If
         colRecips = Nothing
-        Return MoveIt
+        Return moved
 PROC_ERR:
-        ElnetoShared.CYSUtil.YSUtil_MsgBox("Error occurred at line " & rtn & ".  Reason: " & Err.Description, MsgBoxResult.Ok, "MailOrganizer.LookForContacts")
+        ElnetoShared.CYSUtil.YSUtil_MsgBox("Error occurred at line " & atLine & ".  Reason: " & Err.Description, MsgBoxResult.Ok, "MailOrganizer.LookForContacts")
     End Function
     ''' <summary>
     ''' Entries of type "EX" are resolved through CExtendedMAPIProperties. Other types use the
@@ -611,25 +608,23 @@ PROC_ERR:
         On Error GoTo PROC_ERR
 
         Dim EntryID As String
-        Dim Value As String
-        Dim keyNum As Int16
-        Dim j As Int16
+        Dim folderCount As Int16
+        Dim folderIndex As Int16
         Dim StoreID As String
-        Dim rtn As Short
+        Dim atLine As Short
 
-        rtn = 2
+        atLine = 2
         ContactMoveToFolder = False   'make a good guess that it will not return successfully
-        keyNum = CShort(GetSetting(ElnetoShared.CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", Key & "AssocFolderCount", "0"))
-        For j = 1 To keyNum
-            Value = GetSetting(ElnetoShared.CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", Key & "AssocFolderName" & j, "0")
-            EntryID = GetSetting(ElnetoShared.CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", Key & "AssocFolderEntryId" & j, "0")
-            StoreID = GetSetting(ElnetoShared.CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", Key & "AssocFolderStoreId" & j, "0")
-            rtn = 4
+        folderCount = CShort(GetSetting(ElnetoShared.CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", Key & "AssocFolderCount", "0"))
+        For folderIndex = 1 To folderCount
+            EntryID = GetSetting(ElnetoShared.CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", Key & "AssocFolderEntryId" & folderIndex, "0")
+            StoreID = GetSetting(ElnetoShared.CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", Key & "AssocFolderStoreId" & folderIndex, "0")
+            atLine = 4
             If MoveIt(olItem, EntryID, StoreID, "ContactMoveToFolder") Then ContactMoveToFolder = True
         Next
         Exit Function
 PROC_ERR:
-        ElnetoShared.CYSUtil.YSUtil_MsgBox("Error occurred at line " & CStr(rtn) & ".  Reason: " & Err.Description, MsgBoxResult.Ok, "MailOrganizer.ContactMoveToFolder")
+        ElnetoShared.CYSUtil.YSUtil_MsgBox("Error occurred at line " & CStr(atLine) & ".  Reason: " & Err.Description, MsgBoxResult.Ok, "MailOrganizer.ContactMoveToFolder")
     End Function
     ''' <summary>
     ''' Files one item through Redemption. Returns True only when both the message and the target
@@ -641,18 +636,18 @@ PROC_ERR:
                             ByVal whoMovedIt As String) As Boolean
 
         On Error GoTo PROC_ERR
-        Dim rtn As Integer
+        Dim atLine As Integer
         Dim moveWanted As Integer
         Dim mySession As Object
-        Dim rdoMyInbox As Redemption.RDOFolder2
+        Dim rdoTargetFolder As Redemption.RDOFolder2
         Dim rdoMsg As Redemption.RDOMail 'This is an RDO-specific object representing an email
         Dim objRDOSession As Redemption.RDOSession
 
-        rtn = 2
+        atLine = 2
         mySession = m_olApp.Session
 
         objRDOSession = CreateObject("SSOutlook.SSRDOSession")
-        rtn = 4
+        atLine = 4
         ' Only a version string starting with "9" logs on to the default profile. "16.0..." starts
         ' with "1", so later versions share Outlook's own MAPI session.
         If Left(m_olApp.Version, 1) = "9" Then
@@ -661,45 +656,45 @@ PROC_ERR:
         Else
             objRDOSession.MAPIOBJECT = m_olApp.GetNamespace("MAPI").MAPIOBJECT
         End If
-        rtn = 6
+        atLine = 6
         rdoMsg = GetRDOMailItem(objRDOSession, olItem.EntryId, olItem.parent.StoreID)
         If rdoMsg IsNot Nothing Then
-            rtn = 8
-            rdoMyInbox = CType(GetRDOFolder(objRDOSession, olToFolderEntryId, olToFolderStoreId), Redemption.RDOFolder2)
-            If rdoMyInbox IsNot Nothing Then
-                rtn = 10
+            atLine = 8
+            rdoTargetFolder = CType(GetRDOFolder(objRDOSession, olToFolderEntryId, olToFolderStoreId), Redemption.RDOFolder2)
+            If rdoTargetFolder IsNot Nothing Then
+                atLine = 10
                 ' MoveWanted defaults to 1, which moves the item. 0 copies it and leaves the
                 ' original where it was.
                 moveWanted = CInt(GetSetting(ElnetoShared.CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", "MoveWanted", CStr(1)))
                 If moveWanted <> 0 Then
-                    rtn = 11
-                    rdoMsg.Move(rdoMyInbox)
-                    WriteToLog("MoveIt", "Moved Item to " & rdoMyInbox.FolderPath() & " by " & whoMovedIt)
+                    atLine = 11
+                    rdoMsg.Move(rdoTargetFolder)
+                    WriteToLog("MoveIt", "Moved Item to " & rdoTargetFolder.FolderPath() & " by " & whoMovedIt)
                 Else
-                    rtn = 13
-                    rdoMsg.CopyTo(rdoMyInbox)
-                    WriteToLog("MoveIt", "Copied Item to " & rdoMyInbox.FolderPath() & " by " & whoMovedIt)
+                    atLine = 13
+                    rdoMsg.CopyTo(rdoTargetFolder)
+                    WriteToLog("MoveIt", "Copied Item to " & rdoTargetFolder.FolderPath() & " by " & whoMovedIt)
                 End If
                 MoveIt = True
             Else
                 WriteToLog("MoveIt", "Error occurred: Could not fetch the RDO 'Move To' folder")
             End If
-            rdoMyInbox = Nothing
+            rdoTargetFolder = Nothing
         Else
             WriteToLog("MoveIt", "Error occurred: Could not fetch the RDO Mail Item")
         End If
-        rdoMyInbox = Nothing
+        rdoTargetFolder = Nothing
         mySession = Nothing
 
 Exit Function
         'clean-up
 PROC_ERR:
-        ElnetoShared.CYSUtil.YSUtil_MsgBox("Error occurred at line " & rtn & ".  Reason: " & Err.Description, MsgBoxResult.Ok, "MailOrganizer.MoveIt")
+        ElnetoShared.CYSUtil.YSUtil_MsgBox("Error occurred at line " & atLine & ".  Reason: " & Err.Description, MsgBoxResult.Ok, "MailOrganizer.MoveIt")
         ElnetoShared.CYSUtil.YSUtil_MsgBox("Error information: " & whoMovedIt, MsgBoxResult.Ok, "MailOrganizer.MoveIt")
 
         objRDOSession = Nothing
         rdoMsg = Nothing
-        rdoMyInbox = Nothing
+        rdoTargetFolder = Nothing
     End Function
 
     Private Function GetRDOMailItem(ByRef myRDOSession As Redemption.RDOSession, _
