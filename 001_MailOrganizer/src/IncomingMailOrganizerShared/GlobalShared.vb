@@ -25,29 +25,25 @@ Public Module GlobalShared
         'save off this item and let the global object process the item
         On Error GoTo HandleError
 
-        Dim TempFolders As Collection
+        Dim chosenFolders As Collection
         Dim senderText As String
         Dim subjectText As String
-        Dim moduleName As String
-        Dim Message As String
-        Dim SuccessChoosingFolder As Boolean
         Dim aFolder As CFolder
-        Dim l1 As Integer
+        Dim atLine As Integer
 
 
         ' Only one chooser dialog at a time; a call made while one is open returns Nothing at
         ' once.
         If m_userChoosingFolder Then
             m_queueIt = True
-            SuccessChoosingFolder = False
             Exit Function
         End If
 
 
-        Dim frmChooseFolder As frmChooseOutlookFolders4
+        Dim chooser As frmChooseOutlookFolders4
 
         m_userChoosingFolder = True
-        TempFolders = New Collection
+        chosenFolders = New Collection
 
         senderText = olItem.SenderName
         If olItem.SenderEmailType = "SMTP" Then
@@ -57,16 +53,16 @@ Public Module GlobalShared
 
         'Figure out if we need to save off this item...
         m_queueIt = False
-        ' l1 marks progress and is reported as the "line" in the error message.
-        l1 = 2
-        frmChooseFolder = New frmChooseOutlookFolders4
-        With frmChooseFolder
+        ' atLine marks progress and is reported as the "line" in the error message.
+        atLine = 2
+        chooser = New frmChooseOutlookFolders4
+        With chooser
             .Application = olApp
             .SingleFolderOnly = True
             .emailFrom = senderText
             .emailSubject = subjectText
-            l1 = 4
-            TempFolders = .ShowIt
+            atLine = 4
+            chosenFolders = .ShowIt
         End With
 
 
@@ -74,43 +70,39 @@ Public Module GlobalShared
 
 
         ' This path returns Nothing without setting m_queueIt.
-        If TempFolders Is Nothing Then
+        If chosenFolders Is Nothing Then
             Exit Function
         End If
 
-        If TempFolders.Count = 0 Then
+        If chosenFolders.Count = 0 Then
             'Nothing selected - go back and queue it
             m_queueIt = True
             PickOutlookFolder = Nothing
         Else
-            l1 = 16
-            If frmChooseFolder.ErrorOccurred Then
+            atLine = 16
+            If chooser.ErrorOccurred Then
                 ' Need to go back and try to choose again and we've already created a dialog box
                 m_queueIt = True
                 PickOutlookFolder = Nothing
             Else
-                l1 = 18
+                atLine = 18
                 ' The user chose one folder
-                aFolder = TempFolders.Item(1)
-                Message = "FoldersChosen"
-                moduleName = "IOFoldersCollection.Count: " & TempFolders.Count & "; Folder: " & aFolder.Name
-                WriteToLog(Message, moduleName)
+                aFolder = chosenFolders.Item(1)
+                WriteToLog("FoldersChosen", "IOFoldersCollection.Count: " & chosenFolders.Count & "; Folder: " & aFolder.Name)
                 If Not aFolder Is Nothing Then
                     'Return the folder to the calling routine
                     PickOutlookFolder = aFolder
                 End If
             End If
-            l1 = 20
+            atLine = 20
         End If
-        TempFolders = Nothing
+        chosenFolders = Nothing
         m_userChoosingFolder = False
         Exit Function
 
 HandleError:
         m_userChoosingFolder = False
-        moduleName = "Error occurred at line " & l1 & ".  Reason: " & Err.Description
-
-        CYSUtil.YSUtil_MsgBox(moduleName, , "MailOrganizer.PickOutlookFolders")
+        CYSUtil.YSUtil_MsgBox("Error occurred at line " & atLine & ".  Reason: " & Err.Description, , "MailOrganizer.PickOutlookFolders")
 
     End Function
 
@@ -130,30 +122,26 @@ HandleError:
 
         Dim olns As Outlook.NameSpace
         Dim aolFolder As Outlook.MAPIFolder
-        Dim aItem As String
+        Dim entryId As String
 
-        Dim IVCollection As Collection
-        Dim l1 As Integer
+        Dim atLine As Integer
 
-        l1 = 2
+        atLine = 2
         olns = olApp.GetNamespace("MAPI")
 
         aolFolder = Nothing
 
-        IVCollection = New Collection
-        Message = "ProcessQueuedItems"
-        aItem = "Entering with " & m_queuedItems.Count & " queued items"
-        WriteToLog(Message, aItem)
-        l1 = 4
+        WriteToLog("ProcessQueuedItems", "Entering with " & m_queuedItems.Count & " queued items")
+        atLine = 4
 
         Do While m_queuedItems.Count > 0
-            l1 = 6
-            aItem = m_queuedItems.Item(1)
-            l1 = 8
+            atLine = 6
+            entryId = m_queuedItems.Item(1)
+            atLine = 8
             m_queuedItems.Remove(1)
             ' A stale or unknown ID leaves itm as Nothing; it is logged and skipped.
             On Error Resume Next
-            itm = olns.GetItemFromID(aItem)
+            itm = olns.GetItemFromID(entryId)
             Err.Clear()
             On Error GoTo HandleError
             If itm Is Nothing Then
@@ -161,19 +149,19 @@ HandleError:
                 Message = "Warning: Failed to create item from queue...skipping"
                 WriteToLog(moduleName, Message)
             Else
-                l1 = 10
+                atLine = 10
                 ' When no application was passed in, it is taken from the item.
                 If olApp Is Nothing Then
                     olApp = itm.Application
                 End If
-                l1 = 11
+                atLine = 11
                 aFolder = PickOutlookFolder(olApp, itm)
-                l1 = 12
+                atLine = 12
                 If Not aFolder Is Nothing Then
                     moduleName = "ProcessQueuedItems"
                     Message = "Folder: " & aFolder.Name
                     WriteToLog(moduleName, Message)
-                    l1 = 15
+                    atLine = 15
                     aolFolder = GetOutlookFolder(olApp, aFolder.EntryId, aFolder.StoreId)
                     moduleName = "ProcessQueuedItems"
                     Message = "Outlook Folder: " & aolFolder?.Name
@@ -191,7 +179,7 @@ HandleError:
 
             'itm is now a mailitem
             If Not aolFolder Is Nothing Then
-                l1 = 14
+                atLine = 14
                 ' Compared by EntryID only. Items whose folder is the inbox stay put but still
                 ' count in MovedItems.
                 If aolFolder.EntryID <> m_inboxFolderEntryId Then
@@ -203,25 +191,23 @@ HandleError:
             itm = Nothing
             aolFolder = Nothing
         Loop
-        l1 = 16
+        atLine = 16
         moduleName = "ProcessQueuedItems"
         Message = "Leaving after having moved " & MovedItems & " items"
         WriteToLog(moduleName, Message)
         olns = Nothing
         ' olApp is ByRef, so the caller's variable is cleared too.
         olApp = Nothing
-        IVCollection = Nothing
         Exit Sub
 
 HandleError:
 
         ' The loop stops here; IDs not yet taken stay in m_queuedItems.
-        Message = "Error occurred at line " & l1 & ".  Reason: " & Err.Description
+        Message = "Error occurred at line " & atLine & ".  Reason: " & Err.Description
         CYSUtil.YSUtil_MsgBox(Message, , "MailOrganizer.ProcessQueuedItems")
         Err.Clear()
         olns = Nothing
         olApp = Nothing
-        IVCollection = Nothing
     End Sub
 
 
