@@ -166,8 +166,7 @@ Public Class frmChooseOutlookFolders4
                 m_pickedMRU = False
                 m_folderNotOpened = True
                 MsgBox("Folder permission not granted or folder not found.  Please select another folder or choose Cancel and manually file this email.", vbOKOnly, "Incoming Mail Organizer")
-                myStoreId = "Error occurred.  Could not retrieve folder from MRU List: '" & myFolder.Name & "'"
-                YSUtil_MsgBox(myStoreId, MsgBoxResult.Ok, "MailOrganizer.cmdSelectedFolderOK")
+                YSUtil_MsgBox("Error occurred.  Could not retrieve folder from MRU List: '" & myFolder.Name & "'", MsgBoxResult.Ok, "MailOrganizer.cmdSelectedFolderOK")
 
                 myRDOFolder = Nothing
                 myRDOSession = Nothing
@@ -212,8 +211,7 @@ Public Class frmChooseOutlookFolders4
                 Else
                     m_folderNotOpened = True
                     MsgBox("Folder not found or permission not granted.  Please select another folder or choose Cancel and manually file this email.", vbOKOnly, "Incoming Mail Organizer")
-                    myStoreId = "Error occurred.  Could not retrieve folder from path '" & selectedFolder & "'"
-                    YSUtil_MsgBox(myStoreId, MsgBoxResult.Ok, "MailOrganizer.cmdSelectedFolderOK")
+                    YSUtil_MsgBox("Error occurred.  Could not retrieve folder from path '" & selectedFolder & "'", MsgBoxResult.Ok, "MailOrganizer.cmdSelectedFolderOK")
                     myRDOFolder = Nothing
                     myRDOSession = Nothing
                     Exit Sub
@@ -281,8 +279,7 @@ Public Class frmChooseOutlookFolders4
         Exit Sub
 
 ErrorHandler:
-        myStoreId = "Error occurred.  Reason: " & Err.Description
-        YSUtil_MsgBox(myStoreId, MsgBoxResult.Ok, "MailOrganizer.SimulateSelectedFolderOkClick")
+        YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxResult.Ok, "MailOrganizer.SimulateSelectedFolderOkClick")
     End Sub
 
 
@@ -328,9 +325,8 @@ ErrorHandler:
     Private Sub cmdNewFolder_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdNewFolder.Click
         On Error GoTo ErrorHandler
 
-        Dim myStoreId As String
         Dim newFolder As Redemption.RDOFolder
-        Dim frmNewOutlookFolder1 As frmNewOutlookFolder
+        Dim newFolderForm As frmNewOutlookFolder
         Dim myResponse As System.Windows.Forms.DialogResult
         Dim myEntryIdOfNewFolder As String
         Dim myNodeOfNewFolder As System.Windows.Forms.TreeNode
@@ -368,31 +364,31 @@ ErrorHandler:
         If Not parentFolder Is Nothing Then
             'Display the New Folder Dialog
 
-            frmNewOutlookFolder1 = New frmNewOutlookFolder
+            newFolderForm = New frmNewOutlookFolder
             ' Any other item type falls back to "Mail Items".
             If parentFolder.DefaultItemType = Outlook.OlItemType.olAppointmentItem Then
-                frmNewOutlookFolder1.FolderTypeName = "Appointment Items"
+                newFolderForm.FolderTypeName = "Appointment Items"
             ElseIf parentFolder.DefaultItemType = Outlook.OlItemType.olContactItem Then
-                frmNewOutlookFolder1.FolderTypeName = "Contact Items"
+                newFolderForm.FolderTypeName = "Contact Items"
             ElseIf parentFolder.DefaultItemType = Outlook.OlItemType.olJournalItem Then
-                frmNewOutlookFolder1.FolderTypeName = "Journal Items"
+                newFolderForm.FolderTypeName = "Journal Items"
             ElseIf parentFolder.DefaultItemType = Outlook.OlItemType.olMailItem Then
-                frmNewOutlookFolder1.FolderTypeName = "Mail Items"
+                newFolderForm.FolderTypeName = "Mail Items"
             ElseIf parentFolder.DefaultItemType = Outlook.OlItemType.olNoteItem Then
-                frmNewOutlookFolder1.FolderTypeName = "Note Items"
+                newFolderForm.FolderTypeName = "Note Items"
             ElseIf parentFolder.DefaultItemType = Outlook.OlItemType.olPostItem Then
-                frmNewOutlookFolder1.FolderTypeName = "Post Items"
+                newFolderForm.FolderTypeName = "Post Items"
             ElseIf parentFolder.DefaultItemType = Outlook.OlItemType.olTaskItem Then
-                frmNewOutlookFolder1.FolderTypeName = "Task Items"
+                newFolderForm.FolderTypeName = "Task Items"
             Else
-                frmNewOutlookFolder1.FolderTypeName = "Mail Items"
+                newFolderForm.FolderTypeName = "Mail Items"
             End If
-            frmNewOutlookFolder1.FolderParentName = parentFolder.Name
-            myResponse = frmNewOutlookFolder1.ShowDialog
+            newFolderForm.FolderParentName = parentFolder.Name
+            myResponse = newFolderForm.ShowDialog
 
             If myResponse = System.Windows.Forms.DialogResult.OK Then
 
-                newFolderName = frmNewOutlookFolder1.NewOutlookFolderName
+                newFolderName = newFolderForm.NewOutlookFolderName
 
                 If newFolderName <> "" Then
                     atLine = 6
@@ -423,7 +419,7 @@ ErrorHandler:
 
                 End If
             End If
-            frmNewOutlookFolder1.Dispose()
+            newFolderForm.Dispose()
         End If
         parentFolder = Nothing
         myFolder = Nothing
@@ -431,8 +427,7 @@ ErrorHandler:
         Exit Sub
 
 ErrorHandler:
-        myStoreId = "Error occurred at line " & atLine & ".  Reason: " & Err.Description
-        YSUtil_MsgBox(myStoreId, MsgBoxResult.Ok, "MailOrganizer.NewFolder")
+        YSUtil_MsgBox("Error occurred at line " & atLine & ".  Reason: " & Err.Description, MsgBoxResult.Ok, "MailOrganizer.NewFolder")
     End Sub
 
     Private Sub lstSearchResults_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles lstSearchResults.DoubleClick
@@ -442,11 +437,8 @@ ErrorHandler:
     Private Function NativePickFolder() As Boolean
         On Error GoTo ErrorHandler
 
-        Dim myFolderListString As String
-
         Dim myMAPIFolder As Outlook.MAPIFolder
         Dim myFolder As ElnetoShared.CFolder
-        Dim myResult As Boolean = False
 
         myMAPIFolder = m_nameSpace.PickFolder
 
@@ -468,26 +460,25 @@ ErrorHandler:
 
 
 ErrorHandler:
-        myFolderListString = "Error occurred.  Reason: " & Err.Description
-        YSUtil_MsgBox(myFolderListString, MsgBoxResult.Ok, "MailOrganizer.NativePickFolder")
+        YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxResult.Ok, "MailOrganizer.NativePickFolder")
 
-        NativePickFolder = myResult
+        NativePickFolder = False
     End Function
 
     Private Function TwipsToPixelsX(ByVal Twips As Integer) As Integer
         On Error GoTo ErrorHandler
 
-        Dim myTwipsPerPixelX As Integer
+        Dim pixels As Integer
         Dim myDC As System.Drawing.Graphics
 
-        myTwipsPerPixelX = 0
+        pixels = 0
         myDC = Me.CreateGraphics
         ' Twips are 1/1440 inch. 350 twips at 96 DPI is 350*96/1440 = 23.33, stored as 23 pixels.
         ' At 120 DPI it is 29.17, stored as 29.
-        myTwipsPerPixelX = Twips * myDC.DpiX / 1440
+        pixels = Twips * myDC.DpiX / 1440
         myDC.Dispose()
 
-        TwipsToPixelsX = myTwipsPerPixelX
+        TwipsToPixelsX = pixels
         Exit Function
 
 ErrorHandler:
@@ -756,8 +747,7 @@ ErrorHandler:
 ErrorHandler:
         System.Windows.Forms.Cursor.Current = Cursors.Default
 
-        strAppTitle = "Error occurred at line " & atLine & ".  Reason: " & Err.Description
-        YSUtil_MsgBox(strAppTitle, MsgBoxResult.Ok, "frmChooseOutlookFolders4.ChooseOutlookFolders")
+        YSUtil_MsgBox("Error occurred at line " & atLine & ".  Reason: " & Err.Description, MsgBoxResult.Ok, "frmChooseOutlookFolders4.ChooseOutlookFolders")
         Return myFoldersList
     End Function
 
@@ -769,9 +759,7 @@ ErrorHandler:
         On Error GoTo ErrorHandler
         Dim myRDOFolder As Redemption.RDOFolder
         Dim atLine As Integer
-        Dim myFAlse As Boolean = False
         Dim expandIt As Boolean
-        Dim retitle As String
         atLine = 2
 
         WriteToLog("Store: " & myRDOStore.Name & "; Kind: " & myRDOStore.StoreKind.ToString, _
@@ -796,9 +784,8 @@ ErrorHandler:
 
 
 ErrorHandler:
-        retitle = "Error occurred at line " & atLine & ".  Reason: " & Err.Description
-        YSUtil_MsgBox(retitle, MsgBoxResult.Ok, "MailOrganizer.LoadFolderNames")
-        LoadFolderNames = myFAlse
+        YSUtil_MsgBox("Error occurred at line " & atLine & ".  Reason: " & Err.Description, MsgBoxResult.Ok, "MailOrganizer.LoadFolderNames")
+        LoadFolderNames = False
     End Function
 
     ''' <summary>
@@ -815,13 +802,12 @@ ErrorHandler:
         Dim currentNode As System.Windows.Forms.TreeNode = Nothing
         Dim parentCheckState As String
         Dim counter As Integer
-        Dim counter2 As Integer
+        Dim compareResult As Integer
         Dim myRDOSession As Redemption.RDOSession
         Dim myRDOFolder As Redemption.RDOFolder
         Dim atLine As Integer
         Dim result As Boolean
         Dim myNode As System.Windows.Forms.TreeNode
-        Dim selectedFolder As String
         Dim tMRU As String
         Dim tEntryId As String
         Dim tStoreId As String
@@ -940,7 +926,7 @@ ErrorHandler:
             End If
 
             'now for the MRU list
-            counter2 = 0 'KLUDGE
+            compareResult = 0 'KLUDGE
             strAppTitle = YSUtil_GetAppTitle()
 
             For counter = 1 To 15
@@ -955,10 +941,10 @@ ErrorHandler:
 
                 ' A nonzero result from YSUtil_Compare is taken to mean the paths match. A folder
                 ' already in the list keeps its position and is not moved to the top.
-                counter2 = YSUtil_Compare(tempFolder, tMRU)
+                compareResult = YSUtil_Compare(tempFolder, tMRU)
 
 
-                If counter2 <> 0 Then
+                If compareResult <> 0 Then
                     WriteToLog("Found it in the list", _
                     MsgBoxStyle.OkOnly, _
                     "ChooseOutlookFolder")
@@ -966,7 +952,7 @@ ErrorHandler:
 
                 End If
             Next counter
-            If counter2 = 0 Then 'was not found in the list
+            If compareResult = 0 Then 'was not found in the list
                 WriteToLog("Did not find it in the list...adding it", _
                           MsgBoxStyle.OkOnly, _
                           "ChooseOutlookFolder")
@@ -998,27 +984,26 @@ ErrorHandler:
         Exit Function
 
 ErrorHandler:
-        selectedFolder = "Error occurred.  Reason: " & Err.Description
-        YSUtil_MsgBox(selectedFolder, MsgBoxResult.Ok, "MailOrganizer.PrepareFolderList")
+        YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxResult.Ok, "MailOrganizer.PrepareFolderList")
     End Function
 
 
     ''' <summary>
-    ''' Adds a store root node when parent_Renamed is Nothing. Otherwise it adds the children of
-    ''' myBaseRDOParentFolder under parent_Renamed. An error shows a message and leaves the children
+    ''' Adds a store root node when parentNode is Nothing. Otherwise it adds the children of
+    ''' myBaseRDOParentFolder under parentNode. An error shows a message and leaves the children
     ''' added so far in place.
     ''' </summary>
     Private Sub GetFolderNames(ByRef myBaseRDOParentFolder As Redemption.RDOFolder, _
                                 Optional ByRef storeName As String = "", _
-                                Optional ByRef parent_Renamed As System.Windows.Forms.TreeNode = Nothing, _
+                                Optional ByRef parentNode As System.Windows.Forms.TreeNode = Nothing, _
                                 Optional ByVal expandIt As Boolean = False)
-        'parent_renamed should only be nothing for the top folder
+        'parentNode should only be nothing for the top folder
         On Error GoTo ErrorHandler
         Dim myEntryId As String
         Dim myStoreId As String
         Dim myDefaultItemType As String
         Dim myHasSubfolders As String
-        Dim myFAlse As Boolean
+        Dim hasSubfolders As Boolean
         Dim myFoldername As String
         Dim myFullname As String
         Dim atLine As Integer
@@ -1028,7 +1013,7 @@ ErrorHandler:
         Dim myNode As System.Windows.Forms.TreeNode = Nothing
         Dim myRDOFolders As Redemption.RDOFolders
         Dim myRDOFolder As Redemption.RDOFolder
-        Dim myRDOFolder1 As Redemption.RDOFolder2
+        Dim parentRDOFolder As Redemption.RDOFolder2
         Dim myTable As Redemption.MAPITable
         Dim myrecordSet As Object
         Dim counter As Integer
@@ -1036,14 +1021,14 @@ ErrorHandler:
         Dim firstChild As System.Windows.Forms.TreeNode = Nothing
 
         atLine = 2
-        myRDOFolder1 = myBaseRDOParentFolder
+        parentRDOFolder = myBaseRDOParentFolder
 
-        If parent_Renamed Is Nothing Then
+        If parentNode Is Nothing Then
             atLine = 4
             ' If the root folder cannot be read, EntryID stays "", and the store is skipped with a
             ' logged warning instead of an error box.
             On Error Resume Next
-            myEntryId = myRDOFolder1.EntryID
+            myEntryId = parentRDOFolder.EntryID
             If myEntryId = "" Then
                 WriteToLog("Warning: Couldn't get the folder", _
                               MsgBoxStyle.OkOnly, _
@@ -1055,14 +1040,14 @@ ErrorHandler:
             If storeName <> "" Then
                 myFullname = storeName
             Else
-                myFullname = myRDOFolder1.Name
+                myFullname = parentRDOFolder.Name
             End If
             myImageKey = "PersonalFolders" 'conducive for faster loading 
             ' Every node keeps the folder EntryID as its Name and the StoreID in its Tag.
             ' PrepareFolderlist and cmdNewFolder_Click rebuild CFolder objects from these two
             ' fields.
             myNode = TreeView1.Nodes.Add(myEntryId, myFullname, myImageKey)
-            myNode.Tag = myRDOFolder1.StoreID
+            myNode.Tag = parentRDOFolder.StoreID
             ' Only the default store is filled at load time. Every other store root gets a single
             ' placeholder child and is filled on its first expand.
             If expandIt = False Then
@@ -1071,13 +1056,13 @@ ErrorHandler:
                 Exit Sub
             End If
         Else
-            firstChild = parent_Renamed.FirstNode
+            firstChild = parentNode.FirstNode
             firstChild = Nothing
         End If
 
         atLine = 10
 
-        myRDOFolders = myRDOFolder1.Folders
+        myRDOFolders = parentRDOFolder.Folders
         myTable = myRDOFolders.MAPITable
         atLine = 12
         WriteToLog("Fetching folders from MAPI", MsgBoxStyle.OkOnly, "GetFolderNames")
@@ -1103,10 +1088,10 @@ ErrorHandler:
             myImageKey = GetContainerFolderImage(myFullname, myDefaultItemType)
             myHasSubfolders = myrecordSet.Fields("HasSubfolders").Value & ""
 
-            myFAlse = False
+            hasSubfolders = False
             ' The field is turned to text by the concatenation, so only the exact text "True"
             ' marks a folder as having subfolders and gives it a placeholder.
-            If myHasSubfolders = "True" Then myFAlse = True
+            If myHasSubfolders = "True" Then hasSubfolders = True
             atLine = 18
 
             ' Rows come back sorted by FullName. A row with the same name as the row just before
@@ -1117,7 +1102,7 @@ ErrorHandler:
             Else
                 myRDOFolder = Nothing
                 If Not myNode Is Nothing Then
-                    WriteToLog("Now Adding " & myFullname & " to " & myRDOFolder1.FolderPath, MsgBoxStyle.OkOnly, "GetFolderNames")
+                    WriteToLog("Now Adding " & myFullname & " to " & parentRDOFolder.FolderPath, MsgBoxStyle.OkOnly, "GetFolderNames")
                     If myEntryId = mostRecentEntryId Then WriteToLog("ENTRYIds ARE NOT UNIQUE", MsgBoxStyle.OkOnly, "GetFolderNames")
                     mostRecentEntryId = myEntryId
                     mySubNode = myNode.Nodes.Add(myEntryId, myFullname, myImageKey)
@@ -1126,14 +1111,14 @@ ErrorHandler:
                     mySubNode.Tag = myStoreId
                 Else
                     atLine = 24
-                    WriteToLog("Adding " & myFullname & " to " & myRDOFolder1.FolderPath, MsgBoxStyle.OkOnly, "GetFolderNames")
+                    WriteToLog("Adding " & myFullname & " to " & parentRDOFolder.FolderPath, MsgBoxStyle.OkOnly, "GetFolderNames")
                     If myEntryId = mostRecentEntryId Then WriteToLog("ENTRYIDS ARE NOT UNIQUE", MsgBoxStyle.OkOnly, "GetFolderNames")
                     mostRecentEntryId = myEntryId
-                    mySubNode = parent_Renamed.Nodes.Add(myEntryId, myFullname, myImageKey)
+                    mySubNode = parentNode.Nodes.Add(myEntryId, myFullname, myImageKey)
                     mySubNode.Tag = myStoreId
                 End If
                 atLine = 18
-                If myFAlse = True Then
+                If hasSubfolders = True Then
                     myExpanderNode = mySubNode.Nodes.Add("", m_expandingSubfoldersText, "TopLevelFolders")
                 End If
                 ' Entry ID and store ID must both match. Entry IDs alone are not compared across
@@ -1160,7 +1145,7 @@ ErrorHandler:
         End If
 
         firstChild = Nothing
-        myRDOFolder1 = Nothing
+        parentRDOFolder = Nothing
         myrecordSet = Nothing
         myNode = Nothing
         myTable = Nothing
@@ -1243,9 +1228,7 @@ ErrorHandler:
 ErrorHandler:
         System.Windows.Forms.Cursor.Current = Cursors.Default
         TreeView1.EndUpdate()
-        Dim errorText As String
-        errorText = "Error occurred.  Reason: " & Err.Description
-        YSUtil_MsgBox(errorText, 0, "ChooseOutlookFolders.Expand")
+        YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, 0, "ChooseOutlookFolders.Expand")
         Err.Clear()
     End Sub
 
@@ -1277,9 +1260,7 @@ ErrorHandler:
         Exit Sub
 
 ErrorHandler:
-        Dim errorText As String
-        errorText = "Error occurred.  Reason: " & Err.Description
-        YSUtil_MsgBox(errorText, 0, "ChooseOutlookFolders.NodeCheck")
+        YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, 0, "ChooseOutlookFolders.NodeCheck")
         Err.Clear()
     End Sub
 
@@ -1312,9 +1293,7 @@ ErrorHandler:
         Exit Function
 
 ErrorHandler:
-        Dim errorText As String
-        errorText = "Error occurred.  Reason: " & Err.Description
-        YSUtil_MsgBox(errorText, 0, "ChooseOutlookFolders.AllChildrenChecked")
+        YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, 0, "ChooseOutlookFolders.AllChildrenChecked")
         Exit Function
     End Function
 
@@ -1563,8 +1542,7 @@ ErrorHandler:
         Exit Sub
 
 ErrorHandler:
-        tMRUFullfolder = "Error occurred.  Reason: " & Err.Description
-        YSUtil_MsgBox(tMRUFullfolder, MsgBoxResult.Ok, "MailOrganizer.VerifyMRUList")
+        YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxResult.Ok, "MailOrganizer.VerifyMRUList")
     End Sub
 
 
@@ -2081,12 +2059,8 @@ ErrorHandler:
     ''' Rebuilds the search list now and clears the request to reload on the next ShowIt.
     ''' </summary>
     Public Function ReloadFolderList() As Boolean
-        Dim myResult As Boolean
-
-        myResult = LoadFolderList()
+        ReloadFolderList = LoadFolderList()
         SaveSetting(YSUtil_GetAppTitle(), "MailOrganizer", "LoadRefreshWanted", 0)
-
-        ReloadFolderList = myResult
 
     End Function
 
@@ -2138,8 +2112,7 @@ ErrorHandler:
         Return True
 
 ErrorHandler:
-        folder = "Error occurred at line " & atLine & ".  Reason: " & Err.Description
-        YSUtil_MsgBox(folder, MsgBoxResult.Ok, "MailOrganizer.LoadFolderList")
+        YSUtil_MsgBox("Error occurred at line " & atLine & ".  Reason: " & Err.Description, MsgBoxResult.Ok, "MailOrganizer.LoadFolderList")
         Exit Function
     End Function
 
@@ -2172,8 +2145,7 @@ ErrorHandler:
         Exit Sub
 
 ErrorHandler:
-        folder = "Error occurred at line " & atLine & ".  Reason: " & Err.Description
-        YSUtil_MsgBox(folder, MsgBoxResult.Ok, "MailOrganizer.txtSearchFor_TextChanged")
+        YSUtil_MsgBox("Error occurred at line " & atLine & ".  Reason: " & Err.Description, MsgBoxResult.Ok, "MailOrganizer.txtSearchFor_TextChanged")
     End Sub
 
     ''' <summary>
@@ -2182,11 +2154,11 @@ ErrorHandler:
     Private Sub WriteToLog(ByRef msg As String, _
                             ByRef btns As MsgBoxStyle, _
                             ByRef functionName As String)
-        Dim cLog1 As ElnetoShared.CLog
+        Dim log As ElnetoShared.CLog
 
-        cLog1 = New ElnetoShared.CLog
-        cLog1.SaveMessage("MailOrganizer", functionName, msg, False)
-        cLog1 = Nothing
+        log = New ElnetoShared.CLog
+        log.SaveMessage("MailOrganizer", functionName, msg, False)
+        log = Nothing
     End Sub
 
     Private Sub frmChooseOutlookFolders4_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
