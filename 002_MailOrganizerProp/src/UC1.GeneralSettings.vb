@@ -50,33 +50,21 @@ Partial Public Class UC1
   ''' Any key, including navigation keys, marks the page dirty.
   ''' </summary>
   Private Sub cboOrder1_KeyDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles cboOrder1.KeyDown
-    Dim KeyCode As Short = CShort(eventArgs.KeyCode)
-    Dim Shift As Short = CShort(eventArgs.KeyData \ &H10000)
-
     SetDirty()
 
   End Sub
 
   Private Sub cboOrder2_KeyDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles cboOrder2.KeyDown
-    Dim KeyCode As Short = CShort(eventArgs.KeyCode)
-    Dim Shift As Short = CShort(eventArgs.KeyData \ &H10000)
-
     SetDirty()
 
   End Sub
 
   Private Sub cboOrder3_KeyDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles cboOrder3.KeyDown
-    Dim KeyCode As Short = CShort(eventArgs.KeyCode)
-    Dim Shift As Short = CShort(eventArgs.KeyData \ &H10000)
-
     SetDirty()
 
   End Sub
 
   Private Sub cboOrder4_KeyDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles cboOrder4.KeyDown
-    Dim KeyCode As Short = CShort(eventArgs.KeyCode)
-    Dim Shift As Short = CShort(eventArgs.KeyData \ &H10000)
-
     SetDirty()
 
   End Sub
@@ -151,7 +139,7 @@ ErrHandler:
 	''' </summary>
 	Private Sub cmdRunNow_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdRunNow.Click
   On Error GoTo Trap
-    Dim copyingAccount1 As Boolean
+    Dim promptForFolder As Boolean
     Dim copyingAccount2 As Boolean
     Dim appVersion As Integer
     Dim associateContacts As CKeywords
@@ -159,7 +147,7 @@ ErrHandler:
     Dim copiedItem As Object
     Dim copiedOK As Boolean
     Dim defaultFolder As Outlook.MAPIFolder
-		Dim email As Object
+		Dim olItem As Object
     Dim emailCount As Integer
     Dim EntryId As String
     Dim exMapi As CExtendedMAPIProperties
@@ -167,7 +155,7 @@ ErrHandler:
     Dim filterFromEmail2 As String
     Dim filterToAccount1 As Outlook.MAPIFolder
     Dim filterToAccount2 As Outlook.MAPIFolder
-    Dim foundSentCount As Integer
+    Dim movedCount As Integer
     Dim fromFolder1CollectionOK As Boolean
     Dim fromFolder2CollectionOK As Boolean
     Dim i As Integer
@@ -176,22 +164,22 @@ ErrHandler:
 		Dim itemCount As Integer
     Dim j As Integer
     Dim keepGoing As Boolean
-    Dim locationType As Short
+    Dim orderSlot As Short
     Dim moveToFolder As Outlook.MAPIFolder
-    Dim moveToFolder2 As CFolder
+    Dim chosenFolder As CFolder
     Dim moveToFolderEntryId As String
     Dim moveToFolderName As String
     Dim moveToFolderStoreId As String
     Dim oApp As Outlook.Application
     Dim oNameSpace As Outlook.NameSpace
     Dim objItems As Outlook.Items
-	  Dim olItem As Object
-    Dim organizeSettings As Integer
+	  Dim safeItem As Object
+    Dim stepMode As Integer
     Dim OutlookFolder As Outlook.MAPIFolder
     Dim outlookVersion As String
     Dim messageCount As Integer
     Dim sentCount As Integer
-    Dim sentMailTarget As Outlook.MAPIFolder
+    Dim pickedFolder As Outlook.MAPIFolder
     Dim srcText As String
     Dim storeId As String
     Dim tempCollection As Collection
@@ -261,7 +249,7 @@ Else
     ' valid.
     itemCount = objItems.Count
 
-    copyingAccount1 = CBool(GetSetting(CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", "PromptOutlookFolder", CStr(False)))
+    promptForFolder = CBool(GetSetting(CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", "PromptOutlookFolder", CStr(False)))
 
     iCount = 64
 
@@ -289,32 +277,32 @@ Else
     filterFromEmail1 = GetSetting(CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", "FromAccount1", "")
     filterFromEmail2 = GetSetting(CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", "FromAccount2", "")
 
-    foundSentCount = 0
+    movedCount = 0
     For itemLoop = 1 To itemCount
       copiedOK = False
 
       If itemLoop = 1 Then
       iCount = 10
-        email = objItems.GetFirst()
+        olItem = objItems.GetFirst()
       Else
       iCount = 12
-        email = objItems.GetNext()
+        olItem = objItems.GetNext()
       End If
 
-      If Not email Is Nothing Then
+      If Not olItem Is Nothing Then
         iCount = 14
-				' olItem wraps email for reading properties and is what the keyword and contact
-				' scans receive. The raw email is what gets copied.
-				olItem = CreateObject("SSOutlook.SSSafeMailItem")
-				olItem.Item = email
+				' safeItem wraps olItem for reading properties and is what the keyword and contact
+				' scans receive. The raw olItem is what gets copied.
+				safeItem = CreateObject("SSOutlook.SSSafeMailItem")
+				safeItem.Item = olItem
         iCount = 16
 			  WriteToLog("RunNow", "*** Email " & itemLoop & " of " & itemCount)
-			  WriteToLog("RunNow", "*** Type: " & CYSUtil.OutlookTypeName(email))
-				WriteToLog("RunNow", "*** Subject: " & olItem.Subject)
+			  WriteToLog("RunNow", "*** Type: " & CYSUtil.OutlookTypeName(olItem))
+				WriteToLog("RunNow", "*** Subject: " & safeItem.Subject)
 
         iCount = 8
 
-        lblSubject.Text = olItem.Subject
+        lblSubject.Text = safeItem.Subject
         iCount = 86
         OrganizeProgressBar.Value = itemLoop
 
@@ -330,75 +318,75 @@ Else
 
         ' Steps through Order1 to Order4, re-read from settings for each item. The first step that
         ' moves the item ends the walk and counts it.
-        For locationType = 1 To 4
+        For orderSlot = 1 To 4
           If m_keepGoing = False Then
             Exit For
           End If
 
-          If locationType = 1 Then
-            organizeSettings = CInt(GetSetting(CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", "Order1", CStr(0)))
+          If orderSlot = 1 Then
+            stepMode = CInt(GetSetting(CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", "Order1", CStr(0)))
           End If
-          If locationType = 2 Then
-            organizeSettings = CInt(GetSetting(CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", "Order2", CStr(0)))
+          If orderSlot = 2 Then
+            stepMode = CInt(GetSetting(CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", "Order2", CStr(0)))
           End If
-          If locationType = 3 Then
-            organizeSettings = CInt(GetSetting(CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", "Order3", CStr(0)))
+          If orderSlot = 3 Then
+            stepMode = CInt(GetSetting(CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", "Order3", CStr(0)))
           End If
-          If locationType = 4 Then
-            organizeSettings = CInt(GetSetting(CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", "Order4", CStr(0)))
+          If orderSlot = 4 Then
+            stepMode = CInt(GetSetting(CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", "Order4", CStr(0)))
           End If
 
           iCount = 18
 
-          If organizeSettings = 1 Then
-            If copyingAccount1 Then
+          If stepMode = m_confirmationMode Then
+            If promptForFolder Then
               iCount = 20
-              moveToFolder2 = GlobalShared.PickOutlookFolder(oApp, email)
-              If Not moveToFolder2 Is Nothing Then
+              chosenFolder = GlobalShared.PickOutlookFolder(oApp, olItem)
+              If Not chosenFolder Is Nothing Then
 
-                sentMailTarget = GetOutlookFolder(moveToFolder2.EntryId, moveToFolder2.StoreId)
+                pickedFolder = GetOutlookFolder(chosenFolder.EntryId, chosenFolder.StoreId)
                 ' A pick of the Inbox itself is discarded, leaving the item where it is.
-                If Not sentMailTarget Is Nothing AndAlso sentMailTarget.EntryID = defaultFolder.EntryID Then
-                  sentMailTarget = Nothing
+                If Not pickedFolder Is Nothing AndAlso pickedFolder.EntryID = defaultFolder.EntryID Then
+                  pickedFolder = Nothing
                 End If
 
-                moveToFolder2 = Nothing
+                chosenFolder = Nothing
               End If
 
-              If Not sentMailTarget Is Nothing Then
-                copiedOK = MoveItemToFolder(email, sentMailTarget)
+              If Not pickedFolder Is Nothing Then
+                copiedOK = MoveItemToFolder(olItem, pickedFolder)
               End If
 
-              sentMailTarget = Nothing
+              pickedFolder = Nothing
             Else
             iCount = 280
                 ' Each ";" entry is compared with the sender address, then the sender name, then
                 ' (for mail items) the sent-on-behalf-of name. The chain goes on only while
                 ' comparisons return 0. The first entry where it breaks moves the item to
                 ' filterToAccount1 and ends the list.
-                If filterFromEmail1 <> "" AndAlso (CYSUtil.OutlookTypeName(email) = "MailItem" Or CYSUtil.OutlookTypeName(email) = "MeetingItem") Then
+                If filterFromEmail1 <> "" AndAlso (CYSUtil.OutlookTypeName(olItem) = "MailItem" Or CYSUtil.OutlookTypeName(olItem) = "MeetingItem") Then
                 associateContacts = New CKeywords
                 associateContacts.KeywordList = filterFromEmail1
                 associateContacts.KeywordListDelimiter = ";"
               For sentCount = 1 To associateContacts.PhraseCount
-                  WriteToLog("RunNow", "Comparing " & olItem.SenderEmailAddress & " vs " & associateContacts.PhraseItem(sentCount))
-                  WriteToLog("RunNow", "Comparing " & olItem.SenderName & " vs " & associateContacts.PhraseItem(sentCount))
-                  If CYSUtil.OutlookTypeName(email) = "MailItem" Then
-                    WriteToLog("RunNow", "Comparing " & olItem.SentOnBehalfOfName & " vs " & associateContacts.PhraseItem(sentCount))
+                  WriteToLog("RunNow", "Comparing " & safeItem.SenderEmailAddress & " vs " & associateContacts.PhraseItem(sentCount))
+                  WriteToLog("RunNow", "Comparing " & safeItem.SenderName & " vs " & associateContacts.PhraseItem(sentCount))
+                  If CYSUtil.OutlookTypeName(olItem) = "MailItem" Then
+                    WriteToLog("RunNow", "Comparing " & safeItem.SentOnBehalfOfName & " vs " & associateContacts.PhraseItem(sentCount))
                   End If
 
-                  temp1 = olItem.SenderEmailAddress
+                  temp1 = safeItem.SenderEmailAddress
 
                   compOK = CYSUtil.YSUtil_Compare(temp1, associateContacts.PhraseItem(sentCount)) = 0
                If compOK Then
-                    temp2 = olItem.SenderName
+                    temp2 = safeItem.SenderName
                     compOK = CYSUtil.YSUtil_Compare(temp2, associateContacts.PhraseItem(sentCount)) = 0
 
                     'Ok, process we want filtered to match a valid prop:
                     If compOK Then
-                      If CYSUtil.OutlookTypeName(email) = "MailItem" Then
+                      If CYSUtil.OutlookTypeName(olItem) = "MailItem" Then
                         'Then, check to determine if he is sending on behalf of the "FromAccount" ..
-                        temp3 = olItem.SentOnBehalfOfName
+                        temp3 = safeItem.SentOnBehalfOfName
                         compOK = CYSUtil.YSUtil_Compare(temp3, associateContacts.PhraseItem(sentCount)) = 0
                       End If
                     End If
@@ -407,7 +395,7 @@ Else
                   If Not compOK Then
                     If Not filterToAccount1 Is Nothing Then
                     iCount = 282
-                      copiedOK = MoveItemToFolder(email, filterToAccount1)
+                      copiedOK = MoveItemToFolder(olItem, filterToAccount1)
                       WriteToLog("RunNow", "Match found (1)...moved item to folder " & filterToAccount1.Name)
                     End If
                     Exit For
@@ -423,31 +411,31 @@ Else
 
             ' The second account filter runs only when the first made no move.
             If Not copiedOK Then
-              If filterFromEmail2 <> "" AndAlso (CYSUtil.OutlookTypeName(email) = "MailItem" Or CYSUtil.OutlookTypeName(email) = "MeetingItem") Then
+              If filterFromEmail2 <> "" AndAlso (CYSUtil.OutlookTypeName(olItem) = "MailItem" Or CYSUtil.OutlookTypeName(olItem) = "MeetingItem") Then
                 'Here it is checking the sender's name (rather than the recipient's name)
                 associateContacts = New CKeywords
                 associateContacts.KeywordList = filterFromEmail2
                 associateContacts.KeywordListDelimiter = ";"
 
                 For sentCount = 1 To associateContacts.PhraseCount
-                  WriteToLog("RunNow", "Comparing " & olItem.SenderEmailAddress & " vs " & associateContacts.PhraseItem(sentCount))
-                  WriteToLog("RunNow", "Comparing " & olItem.SenderName & " vs " & associateContacts.PhraseItem(sentCount))
-                  If CYSUtil.OutlookTypeName(email) = "MailItem" Then
-                  WriteToLog("RunNow", "Comparing " & olItem.SentOnBehalfOfName & " vs " & associateContacts.PhraseItem(sentCount))
+                  WriteToLog("RunNow", "Comparing " & safeItem.SenderEmailAddress & " vs " & associateContacts.PhraseItem(sentCount))
+                  WriteToLog("RunNow", "Comparing " & safeItem.SenderName & " vs " & associateContacts.PhraseItem(sentCount))
+                  If CYSUtil.OutlookTypeName(olItem) = "MailItem" Then
+                  WriteToLog("RunNow", "Comparing " & safeItem.SentOnBehalfOfName & " vs " & associateContacts.PhraseItem(sentCount))
                   End If
 
                 iCount = 2860
-                temp1 = olItem.SenderEmailAddress
+                temp1 = safeItem.SenderEmailAddress
                 compOK = CYSUtil.YSUtil_Compare(temp1, associateContacts.PhraseItem(sentCount)) = 0
                 If compOK Then
-                    temp2 = olItem.SenderName
+                    temp2 = safeItem.SenderName
                     compOK = CYSUtil.YSUtil_Compare(temp2, associateContacts.PhraseItem(sentCount)) = 0
 
                     'Ok, process we want filtered to match a valid prop:
                     If compOK Then
-                      If CYSUtil.OutlookTypeName(email) = "MailItem" Then
+                      If CYSUtil.OutlookTypeName(olItem) = "MailItem" Then
                         'Then, check to determine if he is sending on behalf of the "FromAccount" ..
-                        temp3 = olItem.SentOnBehalfOfName
+                        temp3 = safeItem.SentOnBehalfOfName
                         compOK = CYSUtil.YSUtil_Compare(temp3, associateContacts.PhraseItem(sentCount)) = 0
                       End If
                     End If
@@ -456,7 +444,7 @@ Else
                   If Not compOK Then
                     If Not filterToAccount2 Is Nothing Then
                       iCount = 2880
-                      copiedOK = MoveItemToFolder(email, filterToAccount2)
+                      copiedOK = MoveItemToFolder(olItem, filterToAccount2)
                       WriteToLog("RunNow", "Match found (2)...moved item to folder " & filterToAccount2.Name)
                     End If
                     Exit For
@@ -470,37 +458,37 @@ Else
           ' Falls back to the fixed default folder when neither filter moved the item.
           If (Not copiedOK) Then
             If Not moveToFolder Is Nothing Then
-                  copiedOK = MoveItemToFolder(email, moveToFolder)
+                  copiedOK = MoveItemToFolder(olItem, moveToFolder)
                 WriteToLog("RunNow", "Moving item to default folder " & moveToFolder.Name)
             End If
           End If
             End If
         End If
 
-          If organizeSettings = 2 Then
+          If stepMode = m_keywordMode Then
             If Not copiedOK Then
               iCount = 40
-              copiedOK = ScanForKeywords(olItem, email, True)
+              copiedOK = ScanForKeywords(safeItem, olItem, True)
             End If
           End If
 
-          If organizeSettings = 3 Then
+          If stepMode = m_associateContactsMode Then
             If Not copiedOK Then
               iCount = 50
-              copiedOK = LookForContacts(olItem, email, True)
+              copiedOK = LookForContacts(safeItem, olItem, True)
             End If
           End If
 
           If copiedOK Then
-            foundSentCount = foundSentCount + 1
+            movedCount = movedCount + 1
             Exit For
           End If
 
-        Next locationType
+        Next orderSlot
 
       End If
+      safeItem = Nothing
       olItem = Nothing
-      email = Nothing
     Next itemLoop
 
     OrganizeProgressBar.Value = OrganizeProgressBar.Minimum
@@ -514,7 +502,7 @@ Else
 
   ' The reported count becomes the number of queued originals, one per successful copy-and-move.
   If Not m_copiedMailCollection Is Nothing Then
-    foundSentCount = m_copiedMailCollection.Count()
+    movedCount = m_copiedMailCollection.Count()
     ' Walking down keeps the remaining indices valid while Remove shifts later items.
     For i = m_copiedMailCollection.Count() To 1 Step -1
       iCount = 72
@@ -528,15 +516,15 @@ Else
     Next i
   End If
   If m_keepGoing Then
-    lblSubject.Text = "Done.  Moved " & foundSentCount & " items."
+    lblSubject.Text = "Done.  Moved " & movedCount & " items."
   Else
-    lblSubject.Text = "Cancelled.  Moved " & foundSentCount & " items."
+    lblSubject.Text = "Cancelled.  Moved " & movedCount & " items."
   End If
 
   filterToAccount1 = Nothing
   filterToAccount2 = Nothing
   moveToFolder = Nothing
-  sentMailTarget = Nothing
+  pickedFolder = Nothing
   defaultFolder = Nothing
   oNameSpace = Nothing
 
@@ -555,7 +543,7 @@ Trap:
 Me.cmdRunNow.Enabled = True
 Me.cmdRunNow.Text = "Run Now"
 System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
-lblSubject.Text = "Done.  Moved " & foundSentCount & " items."
+lblSubject.Text = "Done.  Moved " & movedCount & " items."
 Dim retValue As MsgBoxResult = CYSUtil.YSUtil_MsgBox("Error occurred at line " & CStr(iCount) & ".  Reason: " & Err.Description, , "MailOrganizer.RunNow")
 Err.Clear()
 

@@ -47,7 +47,7 @@ Partial Public Class UC1
 
   ''' <summary>
   ''' These values equal the item positions in the cboOrder lists. cmdRunNow_Click compares the
-  ''' stored order settings against the same literal numbers.
+  ''' stored order settings against them.
   ''' </summary>
   Private Const m_confirmationMode As Integer = 1
   Private Const m_keywordMode As Integer = 2
