@@ -11,22 +11,22 @@ Partial Public Class UC1
 	
 	''' <summary>
 	''' The dialog fills the three strings by reference. The new row takes them in order: key,
-	''' sAddFolder2, sAddFolder.
+	''' keywords, folders.
 	''' </summary>
 	Private Sub AddKeywords()
 		On Error GoTo Trap
-		Dim sAddContact As String = ""
-		Dim sAddFolder As String = ""
-		Dim sAddFolder2 As String = ""
+		Dim key As String = ""
+		Dim folders As String = ""
+		Dim keywords As String = ""
 		Dim keywordFieldsForm As frmKeyword
-		Dim iCount As Integer = grdKeywords.Rows
-		Dim rep As Boolean
+		Dim newRow As Integer = grdKeywords.Rows
+		Dim added As Boolean
 		
     keywordFieldsForm = New frmKeyword
-    rep = keywordFieldsForm.ShowMe(grdKeywords.Row, "ADD", sAddContact, sAddFolder, sAddFolder2)
-    If rep Then
-      grdKeywords.AddItem(sAddContact & vbTab & sAddFolder2 & vbTab & sAddFolder)
-      grdKeywords.RowData(iCount) = sAddContact
+    added = keywordFieldsForm.ShowMe(grdKeywords.Row, "ADD", key, folders, keywords)
+    If added Then
+      grdKeywords.AddItem(key & vbTab & keywords & vbTab & folders)
+      grdKeywords.RowData(newRow) = key
     End If
 
 Exit Sub
@@ -36,18 +36,18 @@ End Sub
 
 Private Sub AddAssociate()
 	On Error GoTo Trap
-	Dim sAddContact As String = ""
-	Dim sAddFolder As String = ""
-	Dim sAddFolder2 As String = ""
-	Dim keywordFieldsForm As frmAssociateContact
-	Dim iCount As Integer = grdContacts.Rows
-	Dim rep As Object
+	Dim key As String = ""
+	Dim folders As String = ""
+	Dim contacts As String = ""
+	Dim contactForm As frmAssociateContact
+	Dim newRow As Integer = grdContacts.Rows
+	Dim added As Object
 	
-    keywordFieldsForm = New frmAssociateContact
-  rep = keywordFieldsForm.ShowMe(grdContacts.Row, "ADD", sAddContact, sAddFolder, sAddFolder2)
-  If rep Then
-    grdContacts.AddItem(sAddContact & vbTab & sAddFolder2 & vbTab & sAddFolder)
-    grdContacts.RowData(iCount) = sAddContact
+    contactForm = New frmAssociateContact
+  added = contactForm.ShowMe(grdContacts.Row, "ADD", key, folders, contacts)
+  If added Then
+    grdContacts.AddItem(key & vbTab & contacts & vbTab & folders)
+    grdContacts.RowData(newRow) = key
   End If
 
   Exit Sub
@@ -57,18 +57,18 @@ Dim ret = CYSUtil.YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, ,
 
   Private Sub EditKeywords()
     On Error GoTo Trap
-    Dim sEditContact As String
-    Dim sEditFolder As String
-    Dim sEditFolder2 As String
+    Dim key As String
+    Dim folders As String
+    Dim keywords As String
     Dim changeKeywordForm As frmKeyword
 
     ' Row 0 is the header, so there is nothing to edit on an empty grid.
     If grdKeywords.Row > 0 Then
-      sEditContact = grdKeywords.TextMatrix(grdKeywords.Row, 0)
-      sEditFolder = grdKeywords.TextMatrix(grdKeywords.Row, 2)
-      sEditFolder2 = grdKeywords.TextMatrix(grdKeywords.Row, 1)
+      key = grdKeywords.TextMatrix(grdKeywords.Row, 0)
+      folders = grdKeywords.TextMatrix(grdKeywords.Row, 2)
+      keywords = grdKeywords.TextMatrix(grdKeywords.Row, 1)
       changeKeywordForm = New frmKeyword
-      changeKeywordForm.ShowMe(grdKeywords.Row, "EDIT", sEditContact, sEditFolder, sEditFolder2)
+      changeKeywordForm.ShowMe(grdKeywords.Row, "EDIT", key, folders, keywords)
       ' After the dialog, the grid is rebuilt from the collection rather than patched.
       FillGridKeywords()
     End If
@@ -80,17 +80,17 @@ Dim ret = CYSUtil.YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, ,
 
   Private Sub EditAssociate()
     On Error GoTo Trap
-    Dim sEditContact As String
-    Dim sEditFolder As String
-    Dim sEditFolder2 As String
-    Dim changeKeywordForm As frmAssociateContact
+    Dim key As String
+    Dim folders As String
+    Dim contacts As String
+    Dim contactForm As frmAssociateContact
 
     If grdContacts.Row > 0 Then
-      sEditContact = grdContacts.TextMatrix(grdContacts.Row, 0)
-      sEditFolder = grdContacts.TextMatrix(grdContacts.Row, 2)
-      sEditFolder2 = grdContacts.TextMatrix(grdContacts.Row, 1)
-      changeKeywordForm = New frmAssociateContact
-      changeKeywordForm.ShowMe(grdContacts.Row, "EDIT", sEditContact, sEditFolder, sEditFolder2)
+      key = grdContacts.TextMatrix(grdContacts.Row, 0)
+      folders = grdContacts.TextMatrix(grdContacts.Row, 2)
+      contacts = grdContacts.TextMatrix(grdContacts.Row, 1)
+      contactForm = New frmAssociateContact
+      contactForm.ShowMe(grdContacts.Row, "EDIT", key, folders, contacts)
       FillGridContacts()
     End If
 
@@ -166,10 +166,10 @@ Dim ret = CYSUtil.YSUtil_MsgBox("Error occurred at line " & CStr(iCount) & ".  R
     Private Sub DeleteAssociate()
       On Error GoTo Trap
       Dim iKey As Short
-      Dim Contact As String
+      Dim key As String
       Dim iFolder As Short
       Dim FolderName As String
-      Dim sKey As String
+      Dim contacts As String
       Dim iCount As Integer = 2
       Dim i As Short
       Dim settingName As String
@@ -190,25 +190,25 @@ Dim ret = CYSUtil.YSUtil_MsgBox("Error occurred at line " & CStr(iCount) & ".  R
 
         iCount = 8
         ' The hidden column 0 holds the contact rule key used in all setting names.
-        Contact = grdContacts.TextMatrix(i, 0)
+        key = grdContacts.TextMatrix(i, 0)
         iCount = 10
         FolderName = grdContacts.TextMatrix(i, 2)
         iCount = 12
-        sKey = grdContacts.TextMatrix(i, 1)
+        contacts = grdContacts.TextMatrix(i, 1)
 
         Dim contactCount As Short
         Dim FolderCount As Short
 
-        contactCount = GetSetting(CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", Contact & "AssocContactCount", CStr(0))
-        FolderCount = CShort(GetSetting(CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", Contact & "AssocFolderCount", CStr(0)))
+        contactCount = GetSetting(CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", key & "AssocContactCount", CStr(0))
+        FolderCount = CShort(GetSetting(CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", key & "AssocFolderCount", CStr(0)))
 
         iCount = 14
         For iFolder = 1 To contactCount
-          settingName = Contact & "AssocContactName" & CStr(iFolder)
+          settingName = key & "AssocContactName" & CStr(iFolder)
           iCount = 140
 
           MyDeleteSetting(CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", settingName)
-          settingName = Contact & "AssocContactTag" & CStr(iFolder)
+          settingName = key & "AssocContactTag" & CStr(iFolder)
           iCount = 142
           MyDeleteSetting(CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", settingName)
 
@@ -217,21 +217,21 @@ Dim ret = CYSUtil.YSUtil_MsgBox("Error occurred at line " & CStr(iCount) & ".  R
         ' AssocContactCount is deleted only when contacts were recorded.
         If contactCount > 0 Then
           iCount = 144
-          settingName = Contact & "AssocContactCount"
+          settingName = key & "AssocContactCount"
           MyDeleteSetting(CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", settingName)
         End If
 
         iCount = 16
         For iFolder = 1 To FolderCount
-          settingName = Contact & "AssocFolderName" & CStr(iFolder)
+          settingName = key & "AssocFolderName" & CStr(iFolder)
           MyDeleteSetting(CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", settingName)
-          settingName = Contact & "AssocFolderEntryId" & CStr(iFolder)
+          settingName = key & "AssocFolderEntryId" & CStr(iFolder)
           MyDeleteSetting(CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", settingName)
-          settingName = Contact & "AssocFolderStoreId" & CStr(iFolder)
+          settingName = key & "AssocFolderStoreId" & CStr(iFolder)
           MyDeleteSetting(CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", settingName)
         Next iFolder
 
-        settingName = Contact & "AssocFolderCount"
+        settingName = key & "AssocFolderCount"
         MyDeleteSetting(CYSUtil.YSUtil_GetAppTitle(), "MailOrganizer", settingName)
       Next iKey
 
