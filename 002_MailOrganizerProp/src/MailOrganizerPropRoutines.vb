@@ -214,7 +214,7 @@ errorHandler:
 
     Private Function InstrWordEx(ByRef Start As Integer, ByRef Source As String, ByRef Find As String, ByRef compareMethod As CompareMethod, Optional ByRef separatorType As sepType = sepType.spacesSymbolsCtrlAndDigits, Optional ByRef Separator As String = Nothing) As Integer
 
-        Dim index As Short
+        Dim charCode As Short
         Dim Pos As Integer
 
         InstrWordEx = 0
@@ -229,18 +229,18 @@ errorHandler:
 
             'Ckeck the characters before  the  Find  Text
             If Pos > 1 Then
-                index = Asc(UCase$(Mid$(Source, Pos - 1, 1)))
+                charCode = Asc(UCase$(Mid$(Source, Pos - 1, 1)))
             Else
                 ' A match at the very start is treated as preceded by a space.
-                index = 32
+                charCode = 32
             End If
 
-            If IsValidChar(index, separatorType, Separator) Then
+            If IsValidChar(charCode, separatorType, Separator) Then
 
                 ' Ckeck the characters after the  Find  Text
-                index = Asc(UCase$(Mid$(Source, Pos + Len(Find), 1)) & " ")
+                charCode = Asc(UCase$(Mid$(Source, Pos + Len(Find), 1)) & " ")
 
-                If IsValidChar(index, separatorType, Separator) Then
+                If IsValidChar(charCode, separatorType, Separator) Then
                     InstrWordEx = Pos
                     Exit Do
                 End If
@@ -249,34 +249,34 @@ errorHandler:
 
     End Function
 
-    Private Function IsValidChar(ByRef char_Renamed As Short, ByRef separatorType As sepType, ByRef Separator As String) As Object
+    Private Function IsValidChar(ByRef charCode As Short, ByRef separatorType As sepType, ByRef Separator As String) As Object
 
-        Dim type As Short
+        Dim charClass As Short
 
         If separatorType = sepType.specialSep Then
             ' With specialSep only the first character of Separator counts, compared upper-cased.
-            IsValidChar = (char_Renamed = Asc(UCase$(Separator)))
+            IsValidChar = (charCode = Asc(UCase$(Separator)))
         Else
-            Select Case char_Renamed
+            Select Case charCode
                 Case Is < 32
                     ' Each Xor isolates the one bit a level adds: control codes give 4, space 1,
                     ' symbols 2, digits 8 and letters 0, so a character separates words only when
                     ' its bit is in separatorType.
-                    type = sepType.spacesSymbolsAndCtrl Xor sepType.spacesAndSymbols
+                    charClass = sepType.spacesSymbolsAndCtrl Xor sepType.spacesAndSymbols
                 Case 32
-                    type = sepType.spacesOnly
+                    charClass = sepType.spacesOnly
                 ' Codes 33-47 and above 90 count as symbols; the input was upper-cased, so A-Z
                 ' (65-90) is the only range that never separates.
                 Case Is < 48, Is > 90
-                    type = sepType.spacesAndSymbols Xor sepType.spacesOnly
+                    charClass = sepType.spacesAndSymbols Xor sepType.spacesOnly
                 Case Is < 58
-                    type = sepType.spacesSymbolsCtrlAndDigits Xor sepType.spacesSymbolsAndCtrl
+                    charClass = sepType.spacesSymbolsCtrlAndDigits Xor sepType.spacesSymbolsAndCtrl
                 Case Is < 65
-                    type = sepType.spacesAndSymbols Xor sepType.spacesOnly
+                    charClass = sepType.spacesAndSymbols Xor sepType.spacesOnly
                 Case Else
-                    type = 0
+                    charClass = 0
             End Select
-            IsValidChar = ((type And separatorType) <> 0)
+            IsValidChar = ((charClass And separatorType) <> 0)
         End If
 
     End Function
@@ -294,7 +294,7 @@ errorHandler:
         '             is omitted
 
         Dim stringArray(0) As Object
-        Dim k As String = ""
+        Dim token As String = ""
         Dim count As Integer
         Dim delim As String
 
@@ -305,24 +305,24 @@ errorHandler:
         End If
 
         Dim i, charPos As Object
-        Dim comp As String
+        Dim character As String
 
         ' Runs of delimiters give no empty tokens, and the last token is flushed on the final
         ' character.
         For i = 1 To Len(inString)
-            comp = Mid(CStr(inString), i, 1)
-            charPos = InStr(delim, comp)
+            character = Mid(CStr(inString), i, 1)
+            charPos = InStr(delim, character)
 
             If charPos = 0 Then
-                k = k & comp
+                token = token & character
             End If
 
             If charPos <> 0 Or i = Len(inString) Then
-                If k > "" Then
+                If token > "" Then
                     count = count + 1
                     ReDim Preserve stringArray(count)
-                    stringArray(count) = k
-                    k = ""
+                    stringArray(count) = token
+                    token = ""
                 End If
             End If
         Next

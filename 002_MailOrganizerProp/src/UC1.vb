@@ -477,13 +477,13 @@ Dim ret = CYSUtil.YSUtil_MsgBox("Error occurred at line " & CStr(iCount) & ".  R
     Dim i As Short
     Dim keywords As CKeywords
     Dim bodyText As String
-    Dim FolderNames As String
+    Dim key As String
     Dim iCount As Integer
     Dim j As Integer
-    Dim k As String
+    Dim keywordList As String
     Dim matchPos As Integer
     Dim PositionKeywords As Short
-    Dim rV As String
+    Dim phrase As String
     Dim str As String
     Dim stringToCompare As String
     Dim OK As Boolean
@@ -504,23 +504,23 @@ Dim ret = CYSUtil.YSUtil_MsgBox("Error occurred at line " & CStr(iCount) & ".  R
       If PositionKeywords > 0 Then
         ' The name comes first in str, so the text before the match is the rule key. For
         ' "12Keywords = invoice,receipt" the key is "12".
-        FolderNames = Microsoft.VisualBasic.Left(str, PositionKeywords - 1)
-        k = regSettings(i, 1)
+        key = Microsoft.VisualBasic.Left(str, PositionKeywords - 1)
+        keywordList = regSettings(i, 1)
         keywords = New CKeywords
-        keywords.KeywordList = k
+        keywords.KeywordList = keywordList
         keywords.KeywordListDelimiter = ","
         Call WriteToLog("PropScanForKeywords", "Keyword list = " & keywords.KeywordList)
         iCount = 8
         stringToCompare = CStr(email.Subject & " " & email.Body)
         For j = 1 To keywords.PhraseCount
           iCount = 10
-          rV = keywords.PhraseItem(j)
+          phrase = keywords.PhraseItem(j)
           iCount = 12
           ' Any non-zero match position counts as a hit.
-          matchPos = FindRegularExpressionMatch(stringToCompare, rV)
+          matchPos = FindRegularExpressionMatch(stringToCompare, phrase)
           If matchPos Then
             iCount = 14
-            ScanForKeywords = KeywordMoveToFolder(FolderNames, olItem, AddItemToList)
+            ScanForKeywords = KeywordMoveToFolder(key, olItem, AddItemToList)
             If ScanForKeywords Then Exit For
           End If
         Next j
@@ -612,7 +612,7 @@ End Function
     On Error GoTo Trap
     Dim appOutlook As Outlook.Application
     Dim copiedMailItemEntryId As String
-    Dim email2 As SafeMailItem
+    Dim safeCopy As SafeMailItem
     Dim iCount As Integer
     Dim olItemCopy As Object
     Dim receivedDate As String
@@ -635,13 +635,13 @@ End Function
     End If
 
     iCount = 10
-    email2 = CreateObject("SSOutlook.SSSafeMailItem")
-    email2.Item = olItemCopy
+    safeCopy = CreateObject("SSOutlook.SSSafeMailItem")
+    safeCopy.Item = olItemCopy
     iCount = 12
     ' The copy's entry ID is taken before the move so AdjustReceivedTime can find the item in the
     ' target folder.
-    copiedMailItemEntryId = email2.EntryId
-    email2.Mileage = copiedMailItemEntryId
+    copiedMailItemEntryId = safeCopy.EntryId
+    safeCopy.Mileage = copiedMailItemEntryId
     iCount = 14
     olItemCopy.Move(theOutlookFolder)
     iCount = 16
@@ -665,7 +665,7 @@ Dim ret As MsgBoxResult
 ret = CYSUtil.YSUtil_MsgBox("Error occurred at line " & CStr(iCount) & ".  Reason: " & Err.Description, MsgBoxStyle.OkOnly, "MailOrganizer.MoveItemToFolder")
 ' A copy that was made but not moved would stay beside the original, so it is removed.
 If iCount >= 8 And iCount <= 14 And Not olItemCopy Is Nothing Then olItemCopy.Delete()
-email2 = Nothing
+safeCopy = Nothing
 olItemCopy = Nothing
 End Function
 
@@ -712,7 +712,7 @@ ret = CYSUtil.YSUtil_MsgBox("Error occurred at line " & CStr(iCount) & ".  Reaso
   Private Function LookForContacts(ByRef email As SafeMailItem, ByRef olItem As Object, ByRef AddItemToList As Boolean) As Boolean
     On Error GoTo Trap
     Dim regSettings As Object
-    Dim c As Boolean
+    Dim firstTime As Boolean
     Dim fromEmailName As String
     Dim fromSmtpAddress As String
     Dim fromX400Address As String
@@ -745,16 +745,15 @@ ret = CYSUtil.YSUtil_MsgBox("Error occurred at line " & CStr(iCount) & ".  Reaso
     toRecips = email.Recipients
     Call WriteToLog("PropLookForContacts", "Num of recips are = " & toRecips.Count)
     iCount = 6
-    c = True
+    firstTime = True
     For i = 1 To toRecips.Count
       iCount = 8
       rcpt = toRecips.Item(i)
       processRecipient = True
-      ' An indeterminate check also skips recipients. Types 2 and 3 are Outlook's CC and BCC
-      ' recipient types.
+      ' An indeterminate check also skips recipients.
       If chkIgnoreCC.CheckState <> CheckState.Unchecked Then
         'If this is a CC or a BCC, skip
-        If rcpt.Type = 2 Or rcpt.Type = 3 Then
+        If rcpt.Type = Outlook.OlMailRecipientType.olCC Or rcpt.Type = Outlook.OlMailRecipientType.olBCC Then
           Call WriteToLog("LookForContacts", "Ignoring a BCC/CC recipient: " & rcpt.Name)
           processRecipient = False
         End If
@@ -876,9 +875,9 @@ ret = CYSUtil.YSUtil_MsgBox("Error occurred at line " & CStr(iCount) & ".  Reaso
               key = Microsoft.VisualBasic.Left(str, CInt(PositionCompare) - 1)
               Call WriteToLog("LookForContacts", "Key = " & key)
               iCount = 20
-              OK = ContactMoveToFolder(key, olItem, c)
+              OK = ContactMoveToFolder(key, olItem, firstTime)
               If OK Then Exit For
-              c = False
+              firstTime = False
             End If
           End If
         Next kount
@@ -941,19 +940,19 @@ Dim ret = CYSUtil.YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, ,
 	''' </summary>
 	Private Function FolderPath(ByRef olFolderItem As Object) As String
     On Error GoTo Trap
-    Dim temp As String
+    Dim path As String
 
     FolderPath = olFolderItem.Name
     If olFolderItem.Class = Outlook.OlObjectClass.olFolder Then
       ' Versions whose number starts with "1" use the FolderPath property. Others build the path
       ' through parent folders.
       If Microsoft.VisualBasic.Left(m_host.OutlookApplication.Version, 1) = "1" Then
-        temp = olFolderItem.FolderPath
+        path = olFolderItem.FolderPath
         ' Strips every leading backslash, so "\\Mailbox\Inbox\Work" becomes "Mailbox\Inbox\Work".
-        While Microsoft.VisualBasic.Left(temp, 1) = "\"
-          temp = Microsoft.VisualBasic.Right(temp, Len(temp) - 1)
+        While Microsoft.VisualBasic.Left(path, 1) = "\"
+          path = Microsoft.VisualBasic.Right(path, Len(path) - 1)
         End While
-        FolderPath = temp
+        FolderPath = path
       ElseIf olFolderItem.parent.Class = Outlook.OlObjectClass.olFolder Then
         FolderPath = FolderPath(olFolderItem.parent) & "\" & olFolderItem.Name
       Else

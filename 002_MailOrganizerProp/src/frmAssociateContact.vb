@@ -38,7 +38,7 @@ Friend Class frmAssociateContact
     End Function
 
     Private Function FolderPath(ByRef olFolderItem As Object) As String
-        Dim strIDName As String
+        Dim path As String
         On Error GoTo ErrorHandler
 
         FolderPath = olFolderItem.Name
@@ -46,11 +46,11 @@ Friend Class frmAssociateContact
             ' When the version string begins with "1", the folder's own FolderPath is used with
             ' leading backslashes stripped, so "\\Mailbox\Inbox" becomes "Mailbox\Inbox".
             If Strings.Left(MailOrganizerPropRoutines.m_host.OutlookApplication.Version, 1) = "1" Then
-                strIDName = olFolderItem.FolderPath
-                Do While Strings.Left(strIDName, 1) = "\"
-                    strIDName = Strings.Right(strIDName, Len(strIDName) - 1)
+                path = olFolderItem.FolderPath
+                Do While Strings.Left(path, 1) = "\"
+                    path = Strings.Right(path, Len(path) - 1)
                 Loop
-                FolderPath = strIDName
+                FolderPath = path
             Else
                 ' Otherwise the path is built by recursing up through parents until a parent is
                 ' not a folder.
@@ -258,16 +258,16 @@ ErrorHandler:
     End Sub
 
     Private Sub ContactButton_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ContactButton.Click
-        Dim lvlist() As Object
-        Dim lvtags() As String
+        Dim existingNames() As Object
+        Dim existingTags() As String
         Dim j As Integer
-        Dim lvitem As String
+        Dim existingName As String
 
         Dim RowCount As Integer
         Dim Recipient As Redemption.SafeRecipient
         Dim SafeRecips As Redemption.SafeRecipients
         Dim x As Integer
-        Dim t As Redemption.MAPIUtils
+        Dim mapiUtils As Redemption.MAPIUtils
 
         Dim ContactNameText As String
         Dim ContactTagText As String
@@ -278,21 +278,21 @@ ErrorHandler:
 
         bHaveExistingValues = False
         If ContactName.Text <> "" Then
-            lvlist = MailOrganizerPropRoutines.Parse(ContactName.Text, ";")
+            existingNames = MailOrganizerPropRoutines.Parse(ContactName.Text, ";")
             bHaveExistingValues = True
             ' The address stored for each listed entry, found by its name before the picked entries
             ' take the first slots; a typed name stands as its own address.
-            ReDim lvtags(UBound(lvlist))
-            For j = 1 To UBound(lvlist)
-                lvtags(j) = Trim(lvlist(j))
+            ReDim existingTags(UBound(existingNames))
+            For j = 1 To UBound(existingNames)
+                existingTags(j) = Trim(existingNames(j))
                 For x = CInt(GetSetting(YSUtil_GetAppTitle, "MailOrganizer", m_key & "AssocContactCount", "0")) To 1 Step -1
-                    If GetSetting(YSUtil_GetAppTitle, "MailOrganizer", m_key & m_RowPrefContactName & x, "") = Trim(lvlist(j)) Then lvtags(j) = GetSetting(YSUtil_GetAppTitle, "MailOrganizer", m_key & m_RowPrefContactTag & x, lvtags(j))
+                    If GetSetting(YSUtil_GetAppTitle, "MailOrganizer", m_key & m_RowPrefContactName & x, "") = Trim(existingNames(j)) Then existingTags(j) = GetSetting(YSUtil_GetAppTitle, "MailOrganizer", m_key & m_RowPrefContactTag & x, existingTags(j))
                 Next x
             Next j
         End If
 
-        t = CreateObject("SSOutlook.SSMAPIUtils")
-        SafeRecips = t.AddressBook(, "Select addresses to associate")
+        mapiUtils = CreateObject("SSOutlook.SSMAPIUtils")
+        SafeRecips = mapiUtils.AddressBook(, "Select addresses to associate")
         If SafeRecips IsNot Nothing Then
 
             If SafeRecips.Count > 0 Then
@@ -347,14 +347,14 @@ ErrorHandler:
             RowCount = x - 1
 
             If bHaveExistingValues Then
-                RowCount = RowCount + UBound(lvlist)
+                RowCount = RowCount + UBound(existingNames)
 
-                For j = 1 To UBound(lvlist)
-                    lvitem = Trim(lvlist(j))
+                For j = 1 To UBound(existingNames)
+                    existingName = Trim(existingNames(j))
                     ' Existing entries are renumbered after the picked ones: 2 picked and 3
                     ' existing gives suffixes 3, 4 and 5, and a count of 5.
-                    SaveSetting(YSUtil_GetAppTitle, "MailOrganizer", m_key & m_RowPrefContactName & CStr(j + (x - 1)), lvitem)
-                    SaveSetting(YSUtil_GetAppTitle, "MailOrganizer", m_key & m_RowPrefContactTag & CStr(j + (x - 1)), lvtags(j))
+                    SaveSetting(YSUtil_GetAppTitle, "MailOrganizer", m_key & m_RowPrefContactName & CStr(j + (x - 1)), existingName)
+                    SaveSetting(YSUtil_GetAppTitle, "MailOrganizer", m_key & m_RowPrefContactTag & CStr(j + (x - 1)), existingTags(j))
                 Next j
 
             End If
@@ -366,8 +366,8 @@ ErrorHandler:
         End If
 
         ' Runs whether or not anything was picked.
-        t.Cleanup()
-        t = Nothing
+        mapiUtils.Cleanup()
+        mapiUtils = Nothing
 
     End Sub
 
